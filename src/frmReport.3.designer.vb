@@ -1,0 +1,50 @@
+Partial Class frmReport
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tpNBodTable As TabPage
+    Friend WithEvents tpProcedures As TabPage
+    Friend WithEvents tpTables As TabPage
+    Friend WithEvents tpTBOD As TabPage
+    Friend WithEvents ToolbarMain As ToolStrip
+    Friend WithEvents tsBtnClose As ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents tsBtnPreview As ToolStripButton
+    Friend WithEvents tsBtnPrint As ToolStripButton
+    Friend WithEvents tsBtnMult As ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents tsBtnCalc As ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents tsBtnHelp As ToolStripButton
+    Friend WithEvents btnResetData As ToolStripButton
+    Friend WithEvents tsBtnPrior As ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents tsBtnOptions As ToolStripButton
+    Friend WithEvents msFile As ToolStripMenuItem
+    Friend WithEvents msFileShowPrior As ToolStripMenuItem
+    Friend WithEvents msFileSaveAnalysis As ToolStripMenuItem
+    Friend WithEvents msFileSaveResiduals As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As ToolStripSeparator
+    Friend WithEvents msFileReset As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As ToolStripSeparator
+    Friend WithEvents msFileText As ToolStripMenuItem
+    Friend WithEvents msFileExcel As ToolStripMenuItem
+    Friend WithEvents msFileSetup As ToolStripMenuItem
+    Friend WithEvents msFilePreview As ToolStripMenuItem
+    Friend WithEvents msFilePrint As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripSeparator
+    Friend WithEvents msFileClose As ToolStripMenuItem
+    Friend WithEvents msReports As ToolStripMenuItem
+    Friend WithEvents msReportsMultiBOD As ToolStripMenuItem
+    Friend WithEvents msReportsTBOD As ToolStripMenuItem
+    Friend WithEvents msReportsNBOD As ToolStripMenuItem
+    Friend WithEvents msReportsLog As ToolStripMenuItem
+    Friend WithEvents msReportsSep As ToolStripSeparator
+    Friend WithEvents msReportsMultiple As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As ToolStripSeparator
+    Friend WithEvents msReportsOptions As ToolStripMenuItem
+    Friend WithEvents msTools As ToolStripMenuItem
+    Friend WithEvents msToolsCalculator As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents msToolsOptions As ToolStripMenuItem
+    Friend WithEvents msHelp As ToolStripMenuItem
+End Class
