@@ -1,5 +1,5 @@
 Partial Class MyFlexGrid
-    Inherits C1.Win.C1FlexGrid.C1FlexGrid
+    Inherits C1.Win.FlexGrid.C1FlexGrid
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then

@@ -359,6 +359,78 @@ Public Class clsExcel
 			End If
 		End With
 	End Sub
+	''' <summary>
+	''' The FlexChart form of the export: a data sheet with each series' points, then a chart sheet
+	''' of scatter series with the chart's titles. Text annotations of the layer that are attached
+	''' to a data point become data labels; title fonts are scaled by FontScaleFactor.
+	''' </summary>
+	Public Sub ExportC1Chart(ByVal FlexChart As C1.Win.Chart.FlexChart, ByVal FontScaleFactor As Single, Optional ByVal SheetNamePrefix As String = "", Optional ByVal Layer As C1.Win.Chart.Annotation.AnnotationLayer = Nothing)
+		With FlexChart
+			AddSheet(SheetNamePrefix & IIf(SheetNamePrefix = "", "", " ") & "Data")
+			For i As Integer = 0 To .Series.Count - 1
+				Dim pts As List(Of clsChartData) = .Series(i).DataSource
+				Dim s As String = .Series(i).Name & " X" & ControlChars.Tab & .Series(i).Name & " Y" & ControlChars.Cr
+				For Each pt As clsChartData In pts
+					s &= pt.X & ControlChars.Tab & pt.Y & ControlChars.Cr
+				Next
+				System.Windows.Forms.Clipboard.SetDataObject(s)
+				Sheet.Paste(Sheet.Range(RangeRef(1, i * 3 + 1, pts.Count + 1, i * 3 + 2)))
+			Next
+			AddChart(SheetNamePrefix & IIf(SheetNamePrefix = "", "", " ") & "Chart")
+			For i As Integer = 0 To .Series.Count - 1
+				Dim n As Integer = CType(.Series(i).DataSource, List(Of clsChartData)).Count
+				Dim ser As Excel.Series = CType(Chart.SeriesCollection.newseries, Excel.Series)
+				ser.Name = .Series(i).Name
+				ser.XValues = Sheet.Range(RangeRef(2, i * 3 + 1, n + 1, i * 3 + 1))
+				ser.Values = Sheet.Range(RangeRef(2, i * 3 + 2, n + 1, i * 3 + 2))
+				ser.AxisGroup = Excel.XlAxisGroup.xlPrimary
+				Select Case .Series(i).ChartType
+					Case C1.Chart.ChartType.Scatter
+						ser.ChartType = Excel.XlChartType.xlXYScatter
+					Case C1.Chart.ChartType.Line
+						ser.ChartType = Excel.XlChartType.xlXYScatterLinesNoMarkers
+					Case Else
+						ser.ChartType = Excel.XlChartType.xlXYScatterLines
+				End Select
+				ser.Border.Color = ColorTranslator.ToWin32(.Series(i).Style.StrokeColor)
+			Next
+			If Layer IsNot Nothing Then
+				For Each L As C1.Win.Chart.Annotation.Text In Layer.Annotations
+					If L.Attachment = C1.Chart.Annotation.AnnotationAttachment.DataIndex Then
+						' Excel point indices start at 1; FlexChart point indices start at 0.
+						Dim pts As Excel.Points = CType(Chart.SeriesCollection(L.SeriesIndex + 1).Points, Excel.Points)
+						pts.Item(L.PointIndex + 1).HasDataLabel = True
+						pts.Item(L.PointIndex + 1).DataLabel.Text = L.Content
+					End If
+				Next
+			End If
+			For I As Integer = 0 To 1
+				Dim xa As Excel.Axis = CType(Chart.Axes(IIf(I = 0, Excel.XlAxisType.xlCategory, Excel.XlAxisType.xlValue), Excel.XlAxisGroup.xlPrimary), Excel.Axis)
+				With CType(IIf(I = 0, .AxisX, .AxisY), C1.Win.Chart.Axis)
+					xa.HasTitle = True
+					xa.AxisTitle.Text = .Title
+					xa.AxisTitle.Font.Size = FlexChart.Font.Size * FontScaleFactor
+					xa.HasMajorGridlines = .MajorGrid
+					If Not Double.IsNaN(.Min) Then xa.MinimumScale = .Min
+					If Not Double.IsNaN(.Max) Then xa.MaximumScale = .Max
+				End With
+			Next
+			Chart.HasTitle = .Header.Content <> ""
+			If Chart.HasTitle Then
+				Chart.ChartTitle.Text = .Header.Content
+				Chart.ChartTitle.Font.Size = FlexChart.Font.Size * FontScaleFactor * 1.2
+			End If
+			Chart.HasLegend = .Legend.Position <> C1.Chart.Position.None
+		End With
+	End Sub
+	''' <summary>
+	''' Saves the workbook under the chosen file name (nothing when the save dialog was cancelled)
+	''' and ends the hidden Excel instance.
+	''' </summary>
+	Public Sub Close()
+		If mFileName <> "" Then Book.SaveAs(mFileName, Excel.XlFileFormat.xlExcel7)
+		App.Quit()
+	End Sub
 	Private Function CellRef(ByVal row As Integer, ByVal col As Integer) As String
 		' Builds letters for columns 1 to 702 (A to ZZ). For example, col 28 gives Int(27/26)=1 ->
 		' "A", then 27 Mod 26=1 -> "B", so "AB".
@@ -403,7 +475,7 @@ Public Class clsExcel
 	End Sub
 
 	Friend Sub AddGridContents(ByVal SectionHeading As String, ByVal fgSource As MyFlexGrid, Optional ByVal ColShift As Integer = 0)
-		Dim fgs As C1.Win.C1FlexGrid.C1FlexGridBase = fgSource
+		Dim fgs As C1.Win.FlexGrid.C1FlexGridBase = fgSource
 		Dim NumRows As Integer = fgs.Rows.Count
 		Dim NumCols As Integer = fgs.Cols.Count
 		' Selects every row and column, fixed ones included, so Clip carries the headers too.

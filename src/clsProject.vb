@@ -85,6 +85,7 @@ Friend Class clsProject
         Nitrogen = 0
         TotalBOD = 1
         Multi = 2
+        NodTotalBOD = 2 'the curve fixed by Fix & Fit in the standard analysis (Component(2))
     End Enum
 
     ''' <summary>
@@ -620,9 +621,9 @@ Friend Class clsProject
                         Input(fil, ReportItem)
                         Input(fil, .BODu)
                         Input(fil, ReportItem)
-                        Input(fil, .BODu2)
-                        Input(fil, ReportItem)
                         Input(fil, .KRate)
+                        Input(fil, ReportItem)
+                        Input(fil, .BODu2)
                         Input(fil, ReportItem)
                         Input(fil, .KRate2)
                         Input(fil, ReportItem)

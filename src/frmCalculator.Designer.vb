@@ -678,16 +678,16 @@ Partial Class frmCalculator
         '
         'fgFvsK
         '
-        Me.fgFvsK.AllowDragging = C1.Win.C1FlexGrid.AllowDraggingEnum.None
+        Me.fgFvsK.AllowDragging = C1.Win.FlexGrid.AllowDraggingEnum.None
         Me.fgFvsK.AllowEditing = False
-        Me.fgFvsK.AllowResizing = C1.Win.C1FlexGrid.AllowResizingEnum.None
-        Me.fgFvsK.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
+        Me.fgFvsK.AllowResizing = C1.Win.FlexGrid.AllowResizingEnum.None
+        Me.fgFvsK.AllowSorting = C1.Win.FlexGrid.AllowSortingEnum.None
         Me.fgFvsK.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.fgFvsK.ColumnInfo = resources.GetString("fgFvsK.ColumnInfo")
         Me.fgFvsK.ContextMenu = Me.mnuInfo
         Me.fgFvsK.ExtendLastCol = True
-        Me.fgFvsK.KeyActionTab = C1.Win.C1FlexGrid.KeyActionEnum.MoveAcross
+        Me.fgFvsK.KeyActionTab = C1.Win.FlexGrid.KeyActionEnum.MoveAcross
         Me.fgFvsK.Location = New System.Drawing.Point(353, 8)
         Me.fgFvsK.Name = "fgFvsK"
         Me.fgFvsK.Rows.DefaultSize = 17

@@ -447,7 +447,7 @@ Public Class frmCalculator
 
         ' Inside a flex grid or its cell editor, Enter is left to the grid. Shift+Enter moves
         ' backward.
-        If e.KeyCode = Keys.Enter And Not (Me.ActiveControl.GetType Is GetType(C1.Win.C1FlexGrid.C1FlexGrid) Or Me.ActiveControl.Parent.GetType Is GetType(C1.Win.C1FlexGrid.C1FlexGrid)) Then
+        If e.KeyCode = Keys.Enter And Not (Me.ActiveControl.GetType Is GetType(C1.Win.FlexGrid.C1FlexGrid) Or Me.ActiveControl.Parent.GetType Is GetType(C1.Win.FlexGrid.C1FlexGrid)) Then
             Me.SelectNextControl(Me.ActiveControl, _
                 Not e.Shift, True, True, True)
         End If

@@ -18,7 +18,7 @@ Partial Class frmImport
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     Friend WithEvents lstFormats As System.Windows.Forms.ListBox
-    Friend WithEvents fgPreview As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents fgPreview As C1.Win.FlexGrid.C1FlexGrid
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
@@ -29,7 +29,7 @@ Partial Class frmImport
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.lstFormats = New System.Windows.Forms.ListBox()
-        Me.fgPreview = New C1.Win.C1FlexGrid.C1FlexGrid()
+        Me.fgPreview = New C1.Win.FlexGrid.C1FlexGrid()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.btnOK = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()

@@ -1,6 +1,6 @@
 Imports System.Drawing.Printing
 
-Imports C1.Win.C1FlexGrid
+Imports C1.Win.FlexGrid
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

@@ -169,13 +169,12 @@ Partial Public Class frmMain
             Dim tabInf = Me.tabInfo
             ' The order of these pages fixes the indexes used by the arrays in
             ' tabInfo_SelectedIndexChanged.
-            tabInf.TabPages(0) = tpWatermark
-            tabInf.TabPages(1) = tpIntroduction
-            tabInf.TabPages(2) = tpPrimer
-            tabInf.TabPages(3) = tpLabProcedures
-            tabInf.TabPages(4) = tpTestDesign
-            tabInf.TabPages(5) = tpDataEntry
-            tabInf.TabPages(6) = tpReading
+            ' Each page is taken out and added at the end, since Mono's TabPages(i) = page
+            ' fails for a page that the control already holds.
+            For Each tp As TabPage In {tpWatermark, tpIntroduction, tpPrimer, tpLabProcedures, tpTestDesign, tpDataEntry, tpReading}
+                tabInf.TabPages.Remove(tp)
+                tabInf.TabPages.Add(tp)
+            Next
             EnableMenus(False)
             GetWindowPos("LTBOD", Me)
 

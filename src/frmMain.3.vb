@@ -168,7 +168,7 @@ Partial Public Class frmMain
             StatusBarPanelText.Text = String.Format("This Project file contains {0} lab tests", NumProjects)
 
             'enable menus
-            EnableMenus()
+            EnableMenus(True)
 
         Catch ex As Exception
             ErrorMsg(, ex)

@@ -3,6 +3,7 @@ Option Infer Off
 
 Imports System.Math
 Imports C1.Win.FlexGrid
+Imports LtBod.clsProject
 
 
 Partial Public Class frmMain

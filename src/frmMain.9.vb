@@ -1,4 +1,4 @@
-Imports C1.Win.C1FlexGrid
+Imports C1.Win.FlexGrid
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
@@ -136,10 +136,10 @@ Partial Public Class frmMain
             .DSTAdjust = chkDST.Checked ' Adjust the time for DST (only valid for the old 1995 data)
 
             ' Save the salinity settings into the Salinity structure
-            If Me.chkSalinity.Checked = True Then .Salinity.Type = clsProject.enumSalinityType.None
             If Me.optSampleSalinityMeasurement.Checked = True Then .Salinity.Type = clsProject.enumSalinityType.Salinity
             If Me.optSampleConductivityMeasurement.Checked = True Then .Salinity.Type = clsProject.enumSalinityType.Conductivity
             If Me.optEnterCorrectionFactorDirectly.Checked = True Then .Salinity.Type = clsProject.enumSalinityType.Factor
+            If Me.chkSalinity.Checked = False Then .Salinity.Type = clsProject.enumSalinityType.None
             ' The one concentration box holds a correction factor, a salinity or a conductivity,
             ' depending on which option is checked. Conductivity is used when neither of the other
             ' two is checked.
@@ -348,9 +348,9 @@ Partial Public Class frmMain
         ThisProject.ProjectData.Modified = True
     End Sub
 
-    Private Sub tbProjectFiles_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbProjectFiles.ButtonClick
+    Private Sub tbProjectFiles_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles tbProjectFiles.ItemClicked
         Dim sChar As Short
-        Select Case e.Button.Tag
+        Select Case e.ClickedItem.Tag
             Case "Add"
                 AddOtherFiles()
             Case "Remove"
@@ -412,7 +412,7 @@ Partial Public Class frmMain
     End Function
 
     Private Sub Controls_AfterEdit(ByVal sender As Object, _
-                  ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+                  ByVal e As C1.Win.FlexGrid.RowColEventArgs)
         ' When the user enters some text, we know the form has been modified
         ErrorProvider.SetError(CType(sender, Control), "")
         ThisProject.ProjectData.Modified = True
@@ -461,7 +461,7 @@ Partial Public Class frmMain
         End Select
     End Sub
 
-    Private Sub fg_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgBOD.AfterEdit, fgNit.AfterEdit
+    Private Sub fg_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.FlexGrid.RowColEventArgs) Handles fgBOD.AfterEdit, fgNit.AfterEdit
         ' The reload rebuilds the grid, so the edited cell is selected and focused again
         ' afterwards.
         SaveForm()
@@ -472,7 +472,7 @@ Partial Public Class frmMain
         fg.Focus()
     End Sub
 
-    Private Sub fg_SetupEditor(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgBOD.SetupEditor
+    Private Sub fg_SetupEditor(ByVal sender As Object, ByVal e As C1.Win.FlexGrid.RowColEventArgs) Handles fgBOD.SetupEditor
         Dim oControl As Control = CType(sender, MyFlexGrid).Editor
         With ErrorProvider
             .SetIconAlignment(oControl, ErrorIconAlignment.MiddleLeft)
@@ -482,7 +482,7 @@ Partial Public Class frmMain
         End With
     End Sub
 
-    Private Sub fg_ValidateEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.ValidateEditEventArgs) Handles fgBOD.ValidateEdit
+    Private Sub fg_ValidateEdit(ByVal sender As Object, ByVal e As C1.Win.FlexGrid.ValidateEditEventArgs) Handles fgBOD.ValidateEdit
         Dim oControl As Control = CType(sender, MyFlexGrid).Editor
         Dim fg As MyFlexGrid = CType(sender, MyFlexGrid)
         Dim strHeading As String

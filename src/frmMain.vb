@@ -38,6 +38,10 @@ Partial Public Class frmMain
     ''' </summary>
     Dim mru As clsMruStripMenu
 
+    Private ActiveVersionNumber As Integer = -1 'index of the test shown in the form, -1 when none
+    Private ReadingButtonsEnabled As Boolean
+    Private PrevReadingButtonsEnabled As Boolean
+
     ''' <summary>
     ''' lyrData is not WithEvents, so no Handles clause can react to it. It stays Nothing until
     ''' assigned, and any use must come after that assignment.
@@ -51,4 +55,20 @@ Partial Public Class frmMain
     ''' </summary>
     Private colfrmReport As Collection
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+
+    Friend WithEvents msHelpContents As System.Windows.Forms.ToolStripMenuItem
 End Class

@@ -44,13 +44,13 @@ Partial Class frmPreferences
         '
         'fgCurveFit
         '
-        Me.fgCurveFit.AllowDragging = C1.Win.C1FlexGrid.AllowDraggingEnum.None
-        Me.fgCurveFit.AllowResizing = C1.Win.C1FlexGrid.AllowResizingEnum.None
-        Me.fgCurveFit.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
+        Me.fgCurveFit.AllowDragging = C1.Win.FlexGrid.AllowDraggingEnum.None
+        Me.fgCurveFit.AllowResizing = C1.Win.FlexGrid.AllowResizingEnum.None
+        Me.fgCurveFit.AllowSorting = C1.Win.FlexGrid.AllowSortingEnum.None
         Me.fgCurveFit.ColumnInfo = "4,1,0,0,0,85,Columns:0{Caption:""Parameter"";}" & Global.Microsoft.VisualBasic.ChrW(9) & "1{Caption:""Seed Value"";}" & Global.Microsoft.VisualBasic.ChrW(9) & "2{Caption:""Minimum"";}" & Global.Microsoft.VisualBasic.ChrW(9) & "3{Capti" & _
             "on:""Maximum"";}" & Global.Microsoft.VisualBasic.ChrW(9)
         Me.HelpProvider.SetHelpString(Me.fgCurveFit, resources.GetString("fgCurveFit.HelpString"))
-        Me.fgCurveFit.KeyActionTab = C1.Win.C1FlexGrid.KeyActionEnum.MoveAcross
+        Me.fgCurveFit.KeyActionTab = C1.Win.FlexGrid.KeyActionEnum.MoveAcross
         Me.fgCurveFit.Location = New System.Drawing.Point(8, 28)
         Me.fgCurveFit.Name = "fgCurveFit"
         Me.fgCurveFit.Rows.Count = 7

@@ -1,4 +1,4 @@
-Imports C1.Win.C1FlexGrid
+Imports C1.Win.FlexGrid
 ''' <summary>
 ''' Edits the current project's curve-fit preferences. OK writes them back and Cancel leaves them
 ''' unchanged. Both hide the form rather than close it, so the caller can still read DialogResult.
@@ -19,7 +19,7 @@ Public Class frmPreferences
             fgCurveFit.SetRow(rownum, "Parameter", "Seed|Value", "Minimum|Value", "Maximum|Value")
             ' The seed column is typed Single and right-aligned.
             .Cols(1).DataType = GetType(System.Single)
-            .Cols(1).TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.RightBottom
+            .Cols(1).TextAlign = C1.Win.FlexGrid.TextAlignEnum.RightBottom
             With ThisProject.ProjectData.Preferences.BODu
                 fgCurveFit.SetRow(rownum, "First Order/Logistics BODu", .Seed, .Minimum, .Maximum)
             End With

@@ -31,10 +31,10 @@ Partial Class frmPrint
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.fgPrint.BackColor = System.Drawing.SystemColors.Window
-        Me.fgPrint.BorderStyle = C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum.None
+        Me.fgPrint.BorderStyle = C1.Win.FlexGrid.Util.BaseControls.BorderStyleEnum.None
         Me.fgPrint.ColumnInfo = "10,1,0,0,0,85,Columns:"
         Me.fgPrint.ForeColor = System.Drawing.SystemColors.WindowText
-        Me.fgPrint.HighLight = C1.Win.C1FlexGrid.HighLightEnum.Never
+        Me.fgPrint.HighLight = C1.Win.FlexGrid.HighLightEnum.Never
         Me.fgPrint.Location = New System.Drawing.Point(16, 8)
         Me.fgPrint.Name = "fgPrint"
         Me.fgPrint.Size = New System.Drawing.Size(704, 448)

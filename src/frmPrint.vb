@@ -1,4 +1,4 @@
-Imports C1.Win.C1FlexGrid
+Imports C1.Win.FlexGrid
 Public Class frmPrint
     ''' <summary>
     ''' Chart and picture images keyed by section heading. The owner-draw handler reads the heading
@@ -19,7 +19,7 @@ Public Class frmPrint
         Dim FgStyle As CellStyle
         Me.Visible = False
         With Me.fgPrint
-            .BorderStyle = C1.Win.C1FlexGrid.Util.BaseControls.BorderStyleEnum.None
+            .BorderStyle = C1.Win.FlexGrid.Util.BaseControls.BorderStyleEnum.None
             .Cols.Fixed = 0
             .Rows.Fixed = 0
             .Rows.Count = 0
@@ -259,7 +259,12 @@ Public Class frmPrint
         chtSource.Style.Border.BorderStyle = tmpBorder
     End Sub
 
-    Private Sub fgPrint_OwnerDrawCell(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs) Handles fgPrint.OwnerDrawCell
+    Friend Sub AddImage(ByVal chtSource As C1.Win.Chart.FlexChart, ByVal SectionHeading As String)
+        ' Image is 8 default columns wide and 20 default rows tall, as for the older chart.
+        AddImage(FlexChartImage(chtSource, New Size(Me.fgPrint.Cols.DefaultSize * 8, Me.fgPrint.Rows.DefaultSize * 20)), SectionHeading)
+    End Sub
+
+    Private Sub fgPrint_OwnerDrawCell(ByVal sender As Object, ByVal e As C1.Win.FlexGrid.OwnerDrawCellEventArgs) Handles fgPrint.OwnerDrawCell
         With e
             Dim strValue As String = fgPrint.Item(.Row, .Col)
             ' Any cell containing ~ is treated as an image cell.
@@ -310,7 +315,7 @@ Public Class frmPrint
                         ' Tabs split the footer into left, centre and right parts. {0} and {1} are
                         ' filled in with page numbers.
                         .Footer = Now & vbTab & vbTab & ("Page {0} of {1}")
-                        .PrintGridFlags = C1.Win.C1FlexGrid.PrintGridFlags.FitToPageWidth
+                        .PrintGridFlags = C1.Win.FlexGrid.PrintGridFlags.FitToPageWidth
 
                         If outputTo = enumOutput.outputPreview Then
                             Dim previewDlg As New MyPrintPreviewDialog
@@ -319,7 +324,7 @@ Public Class frmPrint
                             Do
                             Loop While previewDlg.ShowDialog = Windows.Forms.DialogResult.Retry
                         Else
-                            fgPrint.PrintGrid("LtBod Report", C1.Win.C1FlexGrid.PrintGridFlags.FitToPageWidth, .Header, .Footer)
+                            fgPrint.PrintGrid("LtBod Report", C1.Win.FlexGrid.PrintGridFlags.FitToPageWidth, .Header, .Footer)
                         End If
                     End With
 

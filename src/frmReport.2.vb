@@ -10,7 +10,6 @@ Partial Public Class frmReport
     ''' </summary>
     Dim SelectedSeriesIndex As Integer = -1
     Dim SelectedPointIndex As Integer = -1
-    Private Property SelectedSeries As Series = Nothing
     Dim Dragging As Boolean = False
 
     Public Sub New()

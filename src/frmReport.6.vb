@@ -214,13 +214,13 @@ Partial Public Class frmReport
             ' When both TBOD and NodTotalBOD have fits, the TBOD button is relabelled; the & makes
             ' C its access key.
             If Fit1 <> clsProject.enumFitMethod.None And Fit2 <> clsProject.enumFitMethod.None Then fixfit.btnTBOD.Text = "Fix &Current"
-            ' Yes fixes the TBOD curve and No fixes the nitrogen curve. Any other result,
-            ' including closing the dialog, changes nothing.
+            ' No (Fix TBOD) fixes the TBOD curve and Yes (Fix NBOD) fixes the nitrogen curve. Any
+            ' other result, including closing the dialog, changes nothing.
             Select Case fixfit.ShowDialog(Me)
-                Case DialogResult.Yes
+                Case DialogResult.No
                     blnUseBod = True
                     blnDone = True
-                Case DialogResult.No
+                Case DialogResult.Yes
                     blnUseBod = False
                     blnDone = True
                 Case Else

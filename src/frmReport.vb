@@ -93,6 +93,14 @@ Partial Public Class frmReport
 	''' This field is also Public and starts at 0 until a caller assigns it.
 	''' </summary>
 	Public ThisProjectNum As Integer
+	''' <summary>
+	''' Columns of the multi-component grid that hold the data points (see BuildReport).
+	''' </summary>
+	Private Enum ColNumMulti
+		DataNum = 0
+		ElapsedOcean = 1
+		BODConcOcean = 2
+	End Enum
 
 #End Region
 

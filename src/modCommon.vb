@@ -30,11 +30,17 @@ Module modCommon
     ''' Windows allows only one locked window at a time. Every call must be paired with
     ''' UnlockWindow, or that window stops repainting.
     ''' </summary>
+    ''' <summary>
+    ''' Where user32.dll has no LockWindowUpdate (Mono off Windows), drawing is simply not held back.
+    ''' </summary>
     Public Sub LockWindow(ByVal hWnd As IntPtr)
-        LockWindowUpdate(hWnd)
+        Try
+            LockWindowUpdate(hWnd)
+        Catch ex As TypeLoadException
+        End Try
     End Sub
     Public Sub UnlockWindow()
-        LockWindowUpdate(IntPtr.Zero)
+        LockWindow(IntPtr.Zero)
     End Sub
 
 #Region " Error Handling "
@@ -346,7 +352,7 @@ Module modCommon
 #Region " Chart functions "
 
     <DebuggerStepThrough()> _
-    Public Sub SetupChartContextMenu(ByVal cht As C1.Win.C1Chart.C1Chart, _
+    Public Sub SetupChartContextMenu(ByVal cht As Control, _
             ByVal IsFgChart As Boolean, Optional ByVal ShowMoveItem As Boolean = False)
 
         'Set up a new chart context menu for right-click option to return for retest
@@ -390,9 +396,12 @@ Module modCommon
         sSelItem = sSelItem.Replace("...", "")
         ' One handler serves every chart. The chart is found through the control that opened the
         ' context menu.
-        Dim cht As C1.Win.C1Chart.C1Chart = DirectCast(mi.GetContextMenu.SourceControl, C1.Win.C1Chart.C1Chart)
+        ' The chart is an older C1Chart or a FlexChart; their members are reached late-bound.
+        Dim cht As Object = mi.GetContextMenu.SourceControl
         With cht
-            If sSelItem Like "Copy*" Then
+            If sSelItem Like "Copy*" And TypeOf cht Is C1.Win.Chart.FlexChart Then
+                Clipboard.SetImage(FlexChartImage(cht, cht.Size))
+            ElseIf sSelItem Like "Copy*" Then
                 Clipboard.SetDataObject("")
                 Dim BorderStyle As Integer = .Style.Border.BorderStyle
                 ' Border style 1 is applied only for the copy, and the chart's own style is put
@@ -474,7 +483,7 @@ Module modCommon
             chtGrid.Visible = False
             ' The chart's Tag holds the grid it covers. Setting the field to Nothing makes a
             ' second call do nothing.
-            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = chtGrid.Tag
+            Dim grid As C1.Win.FlexGrid.C1FlexGrid = chtGrid.Tag
             grid.Visible = True
             grid.Select()
             chtGrid.Dispose()
@@ -483,9 +492,9 @@ Module modCommon
 
     End Sub
 
-    Private cht As C1.Win.C1Chart.C1Chart
+    Private cht As Object 'the C1Chart or FlexChart being printed
     Private chtGrid As C1.Win.C1Chart.C1Chart
-    Public Sub PrintChart(ByVal ThisCht As C1.Win.C1Chart.C1Chart, ByVal ShowPreview As Boolean)
+    Public Sub PrintChart(ByVal ThisCht As Control, ByVal ShowPreview As Boolean)
 
         Dim pd As New System.Drawing.Printing.PrintDocument
         AddHandler pd.PrintPage, New System.Drawing.Printing.PrintPageEventHandler(AddressOf pd_PrintChart)
@@ -582,6 +591,12 @@ Module modCommon
         ev.Graphics.DrawString(txt, printFont, printBrush, _
             rcMargin.Right - txtSize.Width, rcMargin.Bottom)
 
+        If TypeOf cht Is C1.Win.Chart.FlexChart Then
+            ev.Graphics.DrawImage(FlexChartImage(cht, DestRect.Size), DestRect)
+            ev.HasMorePages = False
+            Exit Sub
+        End If
+
         'Save the line style
         Dim BorderStyle As C1.Win.C1Chart.BorderStyleEnum = cht.Style.Border.BorderStyle
 
@@ -594,6 +609,50 @@ Module modCommon
         ev.HasMorePages = False
 
     End Sub
+
+    ''' <summary>
+    ''' The FlexChart's picture at the given size, drawn as the chart paints itself.
+    ''' </summary>
+    Friend Function FlexChartImage(ByVal Chart As C1.Win.Chart.FlexChart, ByVal ImageSize As Size) As Bitmap
+        Dim OldSize As Size = Chart.Size
+        Dim bmp As New Bitmap(ImageSize.Width, ImageSize.Height)
+        Chart.Size = ImageSize
+        Chart.DrawToBitmap(bmp, New Rectangle(Point.Empty, ImageSize))
+        Chart.Size = OldSize
+        Return bmp
+    End Function
+
+    ''' <summary>
+    ''' Axes whose limits are NaN scale to all series drawn so far; ForceMinYZero starts such a
+    ''' Y axis at zero unless the data go below it.
+    ''' </summary>
+    Friend Sub SetAxisLimits(ByVal Chart As C1.Win.Chart.FlexChart, ByVal ForceMinYZero As Boolean)
+        If Not ForceMinYZero OrElse Not Double.IsNaN(Chart.AxisY.Min) Then Exit Sub
+        Dim MinY As Double = 0
+        For Each s As C1.Win.Chart.Series In Chart.Series
+            If s.DataSource IsNot Nothing Then
+                For Each pt As clsChartData In s.DataSource
+                    MinY = Math.Min(MinY, pt.Y)
+                Next
+            End If
+        Next
+        Chart.AxisY.Min = MinY
+    End Sub
+
+    ''' <summary>
+    ''' Line pattern for the n-th test's series, cycling as the older chart's patterns 0 to 5 did.
+    ''' </summary>
+    Friend Function ConvertToFlexChartLineStyle(ByVal Index As Integer) As C1.Chart.LinePatternEnum
+        Return Choose(Index Mod 6 + 1, C1.Chart.LinePatternEnum.Solid, C1.Chart.LinePatternEnum.Dash, C1.Chart.LinePatternEnum.Dot,
+                      C1.Chart.LinePatternEnum.DashDot, C1.Chart.LinePatternEnum.DashDotDot, C1.Chart.LinePatternEnum.LongDash)
+    End Function
+
+    ''' <summary>
+    ''' Symbol for the n-th data series: circles for even numbers (BOD), boxes for odd (nitrogen).
+    ''' </summary>
+    Friend Function ConvertToFlexChartMarker(ByVal Index As Integer) As C1.Chart.SymbolMarker
+        Return IIf(Index Mod 2 = 0, C1.Chart.SymbolMarker.Circle, C1.Chart.SymbolMarker.Box)
+    End Function
 
 #End Region
 
@@ -686,6 +745,22 @@ Module modCommon
         End Try
 
     End Function
+
+    ''' <summary>
+    ''' Opens a document of the Help menu with the system's viewer, or runs a program with the
+    ''' given arguments. A missing file or a missing viewer is reported as LaunchFile reports it.
+    ''' </summary>
+    Friend Sub StartProcess(ByVal FileName As String, ByVal Arguments As String)
+        If Arguments Is Nothing Then
+            LaunchFile(FileName)
+        Else
+            Try
+                Process.Start(FileName, Arguments)
+            Catch ex As Exception
+                ErrorMsg("Unable to start " & FileName, ex)
+            End Try
+        End If
+    End Sub
 
     Friend Sub TechSupport()
 

@@ -8,6 +8,7 @@ Module modLtBod
     Friend Const VERSION As String = "4.00" 'Version to write to SAG file
     Friend Const Dashes As String = "- - -"
     Friend Const InvalidExcelChars As String = ":\/?[]"
+    Friend Const FontScaleFactor As Single = 1 'scale of chart fonts in charts exported to Excel
 
     Friend Introduction As String
     Friend ManualFileTALVONOR As String
@@ -43,9 +44,9 @@ Module modLtBod
     Friend ThisFrmMain As frmMain  'frmMNgr form that starts the program
 
     ''' <summary>
-    ''' Three entries, indexed by enumGraphOptions: data, standard and advanced graphs.
+    ''' Four entries, indexed by enumGraphOptions: data, standard, advanced and MDL student curve graphs.
     ''' </summary>
-    Public GraphOptions(2) As GraphOptionsStruct
+    Public GraphOptions(3) As GraphOptionsStruct
 
     Friend Structure GraphOptionsStruct 'Options for displaying graphs of various types
         Dim Display_flyovers As Boolean
@@ -67,6 +68,7 @@ Module modLtBod
         DataGraph = 0 'options for data graph
         StdGraph = 1  'options for standard graph
         AdvGraph = 2  'options for advanced graphs
+        MDLStudentCurveGraph = 3 'options for MDL student curve graphs
     End Enum
 
     Public Enum enumOutput
