@@ -38,6 +38,8 @@ Public Class MyPrintPreviewDialog
         Dim mitemText As String = CType(sender, MenuItem).Text.Replace("...", "").Replace("&", "")
         Select Case mitemText
             Case "Print"
+                ' Mono's preview control leaves its preview controller on the document.
+                Me.Document.PrintController = New System.Drawing.Printing.StandardPrintController
                 Me.Document.Print()
                 Me.Close()
             Case "Page Setup"

@@ -45,13 +45,13 @@ Partial Public Class frmMain
                 ' A new axis is built on each draw. It is used only when chkAxes is checked and a
                 ' non-BOD parameter is plotted.
                 Dim secondaryAxis As New C1.Win.Chart.Axis With {
-                    .Position = C1.Chart.Position.Left,
+                    .Position = C1.Chart.Position.Right,
                     .AxisLine = True,
                     .MajorGrid = False,
                     .Title = ""
                 }
                 With .Legend
-                    .Position = IIf(chkLegend.Checked, C1.Chart.Position.Right, C1.Chart.Position.Auto)
+                    .Position = IIf(chkLegend.Checked, C1.Chart.Position.Right, C1.Chart.Position.None)
                     .BorderStyle.LinePattern = C1.Chart.LinePatternEnum.Custom
                     .BorderStyle.StrokeColor = Color.Black
                 End With
@@ -180,7 +180,8 @@ Partial Public Class frmMain
                                                 ' The series was added at the start of the loop, so
                                                 ' IndexOf finds its index here.
                                                 .SeriesIndex = chtData.Series.IndexOf(ser)
-                                                .PointIndex = j - 1
+                                                ' Point j's own index, before any reaerated point added after it.
+                                                .PointIndex = tempData.Count - IIf(p = 5 AndAlso Project(i).ProjectData.BodPoint(j).Reaerated, 2, 1)
                                                 lyrData.Annotations.Add(anText)
                                             End With
                                         End If
@@ -201,7 +202,7 @@ Partial Public Class frmMain
                                             .StrokeColor = sc
                                             .LinePattern = C1.Chart.LinePatternEnum.Dash
                                         End With
-                                        .ChartType = C1.Chart.ChartType.Scatter
+                                        .ChartType = C1.Chart.ChartType.Line
                                         ' Limit lines run to the elapsed time of the last BOD
                                         ' point.
                                         Dim ptmax As Double = Project(i).ProjectData.BodPoint(Project(i).ProjectData.NumBodPoints).Elapsed

@@ -446,7 +446,7 @@ Module modCommon
 
                     'Export the chart to the Excel file
                     With New clsExcel(dlg.FileName)
-                        .ExportC1Chart(cht)
+                        If TypeOf cht Is C1.Win.Chart.FlexChart Then .ExportC1Chart(cht, FontScaleFactor) Else .ExportC1Chart(cht)
                         .Close()
                     End With
 
@@ -614,12 +614,10 @@ Module modCommon
     ''' The FlexChart's picture at the given size, drawn as the chart paints itself.
     ''' </summary>
     Friend Function FlexChartImage(ByVal Chart As C1.Win.Chart.FlexChart, ByVal ImageSize As Size) As Bitmap
-        Dim OldSize As Size = Chart.Size
-        Dim bmp As New Bitmap(ImageSize.Width, ImageSize.Height)
-        Chart.Size = ImageSize
-        Chart.DrawToBitmap(bmp, New Rectangle(Point.Empty, ImageSize))
-        Chart.Size = OldSize
-        Return bmp
+        ' Drawn at the chart's own size, then scaled: a docked chart keeps its size when set.
+        Dim bmp As New Bitmap(Chart.Width, Chart.Height)
+        Chart.DrawToBitmap(bmp, New Rectangle(Point.Empty, Chart.Size))
+        Return New Bitmap(bmp, ImageSize)
     End Function
 
     ''' <summary>
@@ -632,7 +630,7 @@ Module modCommon
         For Each s As C1.Win.Chart.Series In Chart.Series
             If s.DataSource IsNot Nothing Then
                 For Each pt As clsChartData In s.DataSource
-                    MinY = Math.Min(MinY, pt.Y)
+                    If pt.Y < MinY Then MinY = pt.Y
                 Next
             End If
         Next

@@ -238,8 +238,10 @@ Namespace Microsoft.Office.Interop.Excel
 		''' <summary>A cell or block by its A1 address, such as "A1" or "D1:E11".</summary>
 		Public ReadOnly Property Range(ByVal Cell1 As String) As Range
 			Get
-				Dim a As New ExcelAddress(Cell1)
-				Return New Range(Me, a.Start.Row, a.Start.Column, a.End.Row, a.End.Column)
+				' As Excel does, corners given in either order make the same block ("A2:A1" is A1:A2).
+				Dim c As String() = Cell1.Split(":"c)
+				Dim a As New ExcelCellAddress(c(0)), z As New ExcelCellAddress(c(c.Length - 1))
+				Return New Range(Me, Math.Min(a.Row, z.Row), Math.Min(a.Column, z.Column), Math.Max(a.Row, z.Row), Math.Max(a.Column, z.Column))
 			End Get
 		End Property
 		''' <summary>
