@@ -76,10 +76,10 @@ Partial Public Class frmMain
 #End Region
 
     ''' <summary>
-    ''' Menus start disabled.
+    ''' Menus start disabled, unless Initialize has already opened a project from the command line.
     ''' </summary>
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        EnableMenus(False)
+        EnableMenus(NumProjects > 0)
     End Sub
 
     ''' <summary>

@@ -9,6 +9,9 @@ Partial Public Class frmMain
     Private Sub EnableMenus(tf As Boolean)
         Try
             LockWindow(tabMain.Handle)
+            ' Focus leaves the pages first: Mono's TabControl reads its selected tab while it removes the
+            ' page holding the focus, and fails when that index is already gone.
+            tabMain.Focus()
             tabMain.TabPages.Clear()
             ' The Information tab is always present. The work tabs are added only when a project
             ' is open.
@@ -121,7 +124,10 @@ Partial Public Class frmMain
     ''' Closing runs before Closed. Cancelling here also skips the settings save in frmMain_Closed.
     ''' </summary>
     Private Sub frmMain_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
-        If Not SaveIfModified() Then e.Cancel = True
+        ' Mono validates every field of the form before closing and comes here already cancelled
+        ' when one fails (the empty concentration box of salinity off), so the answer is set
+        ' either way.
+        e.Cancel = Not SaveIfModified()
     End Sub
 
     ''' <summary>
@@ -269,11 +275,12 @@ Partial Public Class frmMain
                 ' ActiverLow returns the index of the test to show. It is used only if it falls
                 ' within the loaded tests.
                 If ReadProject(FileName, ProgressBar, StatusBarPanelText, False, ActiverLow) Then
+                    ' The list is filled first, so the active test can be selected in it.
+                    FillProjectList()
                     If cboVersion.Items.Count > 0 AndAlso ActiverLow <= cboVersion.Items.Count - 1 Then
                         cboVersion.SelectedIndex = ActiverLow
                         ThisProject = Project(ActiverLow)
                     End If
-                    FillProjectList()
                     mru.AddFile(FileName)
 
                     tabMain.SelectedIndex = 1

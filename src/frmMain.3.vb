@@ -78,6 +78,9 @@ Partial Public Class frmMain
     Private Sub CloseFile()
         'close current file
         If SaveIfModified() Then
+            ' Focus leaves the project's fields while the project is still loaded, so their Validated
+            ' handlers (txtProjName_Validated refills the test list) run before it is dropped.
+            tabMain.Focus()
             ' Report forms are closed before the project data is cleared, so none stays open
             ' without a project.
             CloseReportForms()

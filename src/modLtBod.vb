@@ -312,14 +312,14 @@ Module modLtBod
                     Dim NumProjectsToAdd As Integer = CInt(Val(NumProjectsStr))
                     ReDim Preserve Project(NumProjects + NumProjectsToAdd - 1)
                     For i As Integer = NumProjects To NumProjects + NumProjectsToAdd - 1
-                        If StatusBarPanel IsNot Nothing Then StatusBarPanel.Text = $"Loading test {i + 1} or {NumProjects + NumProjectsToAdd} from {ThisFileName}..."
+                        If StatusBarPanel IsNot Nothing Then StatusBarPanel.Text = $"Loading test {i + 1} or {Project.Length} from {ThisFileName}..."
 
                         Project(i) = New clsProject
                         If Not Project(i).ReadModelData(File, ProgressBar) Then FileClose(File) : Return False
+                        'increment number of projects, so CheckDuplicateName checks the test just read
+                        NumProjects += 1
                         CheckDuplicateName() 'make sure unique name is used
                     Next
-                    'increment number of projects
-                    NumProjects += NumProjectsToAdd
                 Else 'read all data in from this file, discarding the other projects if this file is already open
                     'number of models in the next section:
                     NumProjects = CInt(Val(NumProjectsStr))
