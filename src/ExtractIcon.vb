@@ -55,6 +55,9 @@ Public Class ExtractIcon
         Try
             SHGetFileInfo(strPath, 0, info, cbFileInfo, flags)
             Return Icon.FromHandle(info.hIcon)
+        Catch ex As TypeLoadException
+            ' Shell32 is Windows-only; elsewhere (Mono) the file's associated icon stands in.
+            Return Icon.ExtractAssociatedIcon(strPath)
         Catch ex As Exception
             ' Any failure is reported and Nothing is returned, so callers must check the result
             ' before using or disposing it.
@@ -69,7 +72,12 @@ Public Class ExtractIcon
         ' DestroyIcon must free it.
         Dim handle As IntPtr = ico.Handle
         ico.Dispose()
-        DestroyIcon(handle)
+        Try
+            DestroyIcon(handle)
+        Catch ex As TypeLoadException
+            ' Without User32's DestroyIcon (Mono) the icon came from ExtractAssociatedIcon,
+            ' which Dispose frees.
+        End Try
     End Sub
 
     <dllimport("User32.dll")> Private Shared Function DestroyIcon(ByVal handle As IntPtr) As Boolean

@@ -316,8 +316,6 @@ Friend Class clsProject
             Errors.Initialize()
             FileName = ""
             Modified = False
-            NumOtherProjectFiles = 0
-            ReDim OtherProjectFiles(0)
 
             NumComponents = 0
             ReDim Component(0)

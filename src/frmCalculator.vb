@@ -387,11 +387,14 @@ Public Class frmCalculator
 
         'Now be sure each tab page is in the desired position
         With Me.tabMain
-            ' Reassigning the pages puts the f Ratio tab at index 1 and DO Saturation at index 2.
-            ' tabMain_SelectedIndexChanged depends on this order.
-            .TabPages(0) = Me.tpBod
-            .TabPages(1) = Me.tpFvsK
-            .TabPages(2) = Me.tpDoSat
+            ' Re-adding the pages after BOD Kinetics puts the f Ratio tab at index 1 and DO
+            ' Saturation at index 2. tabMain_SelectedIndexChanged depends on this order. Each page
+            ' is taken out and added at the end, since Mono's TabPages(i) = page fails for a page
+            ' the control holds.
+            For Each tp As TabPage In {Me.tpFvsK, Me.tpDoSat}
+                .TabPages.Remove(tp)
+                .TabPages.Add(tp)
+            Next
         End With
 
         Initializing = True

@@ -84,6 +84,7 @@ Partial Public Class frmMain
             FileName = ""
             NumProjects = 0
             Project = Nothing
+            NumOtherProjectFiles = 0
             cboVersion.Items.Clear()
             lstTests.Items.Clear()
             Text = "Long-Term BOD Analysis Editor"

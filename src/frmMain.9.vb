@@ -317,7 +317,7 @@ Partial Public Class frmMain
         ' one returns.
         lvFileList.Enabled = False
         Try
-            Process.Start(sFile)
+            OpenWithViewer(sFile)
         Catch ex As Exception
             MessageBox.Show("No program is associated with this file extension. Attempting to open with WordPad.", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ' Process.Start throws when no program is registered for the file, so WordPad is tried

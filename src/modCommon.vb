@@ -734,7 +734,7 @@ Module modCommon
                 ErrorMsg("Desired file not found: " & FileName)
                 Return False
             End If
-            Process.Start(FileName)
+            OpenWithViewer(FileName)
             Return True
         Catch ex As Exception
             MessageBox.Show("You must have the appropriate application installed on " & _
@@ -745,6 +745,18 @@ Module modCommon
         End Try
 
     End Function
+
+    ''' <summary>
+    ''' Opens a document with its viewer. Mono on Linux does not reach the desktop's viewer through
+    ''' Process.Start of a document, so there it goes to xdg-open, with backslashes made slashes.
+    ''' </summary>
+    Friend Sub OpenWithViewer(ByVal FileName As String)
+        If System.IO.Path.DirectorySeparatorChar = "\"c Then
+            Process.Start(FileName)
+        Else
+            Process.Start("xdg-open", """" & FileName.Replace("\", "/") & """")
+        End If
+    End Sub
 
     ''' <summary>
     ''' Opens a document of the Help menu with the system's viewer, or runs a program with the
@@ -841,6 +853,8 @@ Module modCommon
                 .KeyPreview = True
                 AddHandler .KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf modCommon.KeyUp_Handler)
                 .Cursor = Cursors.WaitCursor
+                ' Reading or writing a project sets the bar's Maximum to its point count.
+                .ProgressBar.Maximum = 100
                 .ProgressBar.Value = 0
                 With .StatusBarPanelText
                     If StatusText <> "" Then

@@ -281,6 +281,7 @@ Module modLtBod
                 Else
                     NumProjects = 1
                     ReDim Project(0)
+                    NumOtherProjectFiles = 0
                 End If
                 If StatusBarPanel IsNot Nothing Then StatusBarPanel.Text = String.Format("Loading legacy test from {0}...", ThisFileName)
                 'Read in Project Information
