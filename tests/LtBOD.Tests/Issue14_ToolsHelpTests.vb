@@ -48,9 +48,9 @@ Public Class Issue14_ToolsHelpTests
     End Sub
 
     ''' <summary>
-    ''' Other Files: files are added with their icons (Shell32 is missing under Mono), removed and
-    ''' reported when missing; a new test (as Lab Test > New, an analysis or the calculator make)
-    ''' keeps the list, and the list goes out and comes back with the project file.
+    ''' Other Files: files are added and dropped with their icons (Shell32 is missing under Mono),
+    ''' removed and reported when missing; a new test (as Lab Test > New, an analysis or the
+    ''' calculator make) keeps the list, and the list goes out and comes back with the project file.
     ''' </summary>
     <Fact>
     Public Sub OtherFilesListAndProjectFile()
@@ -59,13 +59,14 @@ Public Class Issue14_ToolsHelpTests
         Dim d As String = TempDir()
         Dim a As String = Path.Combine(d, "a.txt"), b As String = Path.Combine(d, "b.csv")
         File.WriteAllText(a, "a") : File.WriteAllText(b, "b")
+        modLtBod.ThisProject = New clsProject
         Dialogs.Answering(DialogResult.OK, Sub()
                                                Invoke(main, "AddOtherFile", a)
-                                               Invoke(main, "AddOtherFile", b)
+                                               Invoke(main, "lvFileList_DragDrop", main.lvFileList, New DragEventArgs(
+                                                   New DataObject(DataFormats.FileDrop, {b}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
                                            End Sub)
         Assert.Equal({a, b}, main.lvFileList.Items.Cast(Of ListViewItem).Select(Function(i) CStr(i.Tag)).ToArray())
         Assert.Equal(2, main.ilSmallIcons.Images.Count)
-        modLtBod.ThisProject = New clsProject
         main.lvFileList.Items(0).Selected = True
         Invoke(main, "RemoveOtherFiles")
         Assert.Equal(1, main.lvFileList.Items.Count)
