@@ -78,7 +78,7 @@ Public Class frmImport
         With fName
             .FileName = ""
             .DefaultExt = "bod"
-            .Filter = "Import Files (*.txt,*.csv,*.xls)|*.txt;*.csv;*.xls"
+            .Filter = "Import Files (*.txt,*.csv,*.xlsx)|*.txt;*.csv;*.xlsx"
             .CheckFileExists = True
             .AddExtension = True
             .Multiselect = False
@@ -88,7 +88,7 @@ Public Class frmImport
                 ' The filter can be overridden by typing a pattern, so the extension is checked
                 ' again. A name typed without an extension gets ".bod" added, which fails this
                 ' check.
-                If Not (.FileName.ToUpper Like "*.TXT" Or .FileName.ToUpper Like "*.CSV" Or .FileName.ToUpper Like "*.XLS") Then
+                If Not (.FileName.ToUpper Like "*.TXT" Or .FileName.ToUpper Like "*.CSV" Or .FileName.ToUpper Like "*.XLSX") Then
                     ErrorMsg("Cannot import this type of file.")
                     Exit Sub
                 Else
@@ -129,7 +129,7 @@ Public Class frmImport
             Next
             Dim hFile As Short = FreeFile()
             Dim thisLine As Short = 1
-            If ifile.ToUpper Like "*.XLS" Then
+            If ifile.ToUpper Like "*.XLSX" Then
                 Dim xls As C1FlexGrid
                 Try
                     xls = New C1FlexGrid
@@ -163,7 +163,9 @@ Public Class frmImport
                 xls = Nothing
             Else
                 Try
-                    FileOpen(hFile, ifile, OpenMode.Input, OpenAccess.Read)
+                    ' Shared: checking the headings box below runs FillPreview again while the file
+                    ' is open, and Mono's default share refuses that second open.
+                    FileOpen(hFile, ifile, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
                 Catch ex As Exception
                     ErrorMsg("Error while trying to open " & ifile, ex)
                     Me.Close()

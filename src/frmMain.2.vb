@@ -9,6 +9,9 @@ Partial Public Class frmMain
     Private Sub EnableMenus(tf As Boolean)
         Try
             LockWindow(tabMain.Handle)
+            ' Mono's TabControl fails when a removed page holds the focus, so the tab control
+            ' takes it first.
+            tabMain.Focus()
             tabMain.TabPages.Clear()
             ' The Information tab is always present. The work tabs are added only when a project
             ' is open.

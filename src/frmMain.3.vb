@@ -206,7 +206,7 @@ Partial Public Class frmMain
 
     Private Sub mnu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles msFileOpen.Click, msFileOpenLast.Click,
 msFileSave.Click, msFileSaveAs.Click, msFileClose.Click, msFileText.Click, msFileExcel.Click, msFileSetup.Click, msFilePreview.Click,
-msFilePrint.Click, msFileExit.Click, msVersionNew.Click, msVersionRemove.Click, msVersionOrder.Click, msVersionAdd.Click,
+msFilePrint.Click, msFileExit.Click, msVersionNew.Click, msVersionImport.Click, msVersionRemove.Click, msVersionOrder.Click, msVersionAdd.Click,
 msVersionSave.Click, msAnalyzeSimple.Click, msAnalyzeMulti.Click
 
         'Menu Handler for main menus

@@ -57,6 +57,7 @@ Partial Public Class frmMain
                 ' Must be set before the grids are sized, because the row counts read this field
                 ' back.
                 txtMaxRows.Text = CStr(.MaxGridRows)
+                txtNtoNBOD.Text = CStr(.NtoNBOD)
 
                 'Update to make sure data are calculated
                 ThisProject.CalcProcess()

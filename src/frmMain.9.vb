@@ -155,6 +155,7 @@ Partial Public Class frmMain
             End With
 
             .MaxGridRows = Val(txtMaxRows.Text)
+            .NtoNBOD = Val(txtNtoNBOD.Text)
             ' Load Bounds DateGrid into the Errors structure
             With fgBounds
                 sRow = 1
