@@ -1184,6 +1184,11 @@ Namespace C1.Win.FlexGrid
             UpdateScrollBars() : Invalidate()
         End Sub
 
+        ''' <summary>Typed characters start an edit, so they reach the grid before any label's mnemonic.</summary>
+        Protected Overrides Function IsInputChar(charCode As Char) As Boolean
+            Return True
+        End Function
+
         Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
             Select Case keyData And Keys.KeyCode
                 Case Keys.Up, Keys.Down, Keys.Left, Keys.Right, Keys.Enter, Keys.Home, Keys.End, Keys.PageUp, Keys.PageDown, Keys.Escape
