@@ -1,4 +1,4 @@
-#Region " Imports "
+﻿#Region " Imports "
 
 Imports System.ComponentModel
 Imports System.IO
@@ -70,8 +70,11 @@ Partial Public Class frmReport
             .Add(tpProcedures)
         End With
         With tabDataSeries
-            .TabPages.Item(0) = tpTBOD
-            .TabPages.Item(1) = tpNBOD
+            ' Cleared and added in order as TabMain above, since Mono's TabPages(i) = page fails
+            ' for a page that the control already holds.
+            .TabPages.Clear()
+            .TabPages.Add(tpTBOD)
+            .TabPages.Add(tpNBOD)
         End With
         SetupChartContextMenu(IIf(IsMultiComponent, chtMulti, chtData), False, True)
 
@@ -571,9 +574,8 @@ Partial Public Class frmReport
                     Dim elapsed As Double
                     Dim BOD As Double
                     If thisComponentNum = enumDataSeries.Cumulative Then ' Overall BOD fit
-                        ' Operator precedence matters here: * and / bind tighter than \, so this
-                        ' expression is not ((i - 1) \ 3) scaled by the last elapsed time.
-                        elapsed = (i - 1) \ 3 * BFC.DataPoint(BFC.NumPoints).Elapsed / 100
+                        ' Three samples per step: ((i - 1) \ 3) scaled by the last elapsed time.
+                        elapsed = ((i - 1) \ 3) * BFC.DataPoint(BFC.NumPoints).Elapsed / 100
                         If ((i - 1) Mod 3) = 1 Then ' Leading predictions with no components underneath
                             BOD = BFC.Predicted(elapsed)
                         Else
