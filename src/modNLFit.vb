@@ -247,10 +247,10 @@ BEGIN:
         Dim di As Double
         Dim y As Double
         Dim DIF() As Double
-        ReDim DIF(M)
+        ReDim DIF(N)
         ' The upper triangle of XINFO becomes J'J and GMATRIX becomes J'r, where J holds the
-        ' numeric derivatives and r the residuals, model minus measured. DIF is sized by M but
-        ' indexed by parameter, so N must not exceed M.
+        ' numeric derivatives and r the residuals, model minus measured. DIF holds one derivative
+        ' per parameter.
         IRESP = 1
 
         For I = 1 To N

@@ -9,15 +9,15 @@ Imports System.Windows.Forms
 Public Class Issue11_ReportTests
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
-    ''' <summary>A one-test project whose BOD points follow F(t) at 2, 4, ... 40 days, shown in a new report window.</summary>
-    Private Shared Function OpenReport(F As Func(Of Double, Double)) As frmReport
+    ''' <summary>A one-test project whose BOD points follow F(t) at 2, 4, ... 2n days, shown in a new report window.</summary>
+    Private Shared Function OpenReport(F As Func(Of Double, Double), Optional n As Integer = 20) As frmReport
         Dim p As New clsProject
         With p.ProjectData
             .Name = "Fit Test"
             .DataTypeBOD = clsProject.enumDataType.LabTS1
-            .NumBodPoints = 20
-            ReDim .BodPoint(20)
-            For i As Integer = 1 To 20
+            .NumBodPoints = n
+            ReDim .BodPoint(n)
+            For i As Integer = 1 To n
                 .BodPoint(i).Elapsed = 2 * i
                 .BodPoint(i).BOD = F(2 * i)
                 .BodPoint(i).Initials = "" : .BodPoint(i).Remarks = ""
@@ -64,7 +64,9 @@ Public Class Issue11_ReportTests
         Assert.True(c.IsNLFit)
         Assert.Equal(20, c.BODu, 2)
         Assert.Equal(0.1, c.KRate, 3)
-        Assert.True(frm.chtData.Series.Count > 0)
+        ' The drawn curve spans the test, to the last point's 40 days.
+        Dim curve = frm.chtData.Series.Cast(Of C1.Win.Chart.Series)().First(Function(x) x.Name = "TBOD Curve Fit")
+        Assert.Equal(40, CType(curve.DataSource, List(Of clsChartData)).Max(Function(pt) pt.X), 6)
 
         ' A slider moves BODu and the curve is no longer the best fit; Recalc Best Fit refits.
         frm.ds1Bod.Value = 25
@@ -136,6 +138,14 @@ Public Class Issue11_ReportTests
         c = ChooseFit(frm, "First Order Fit")
         Assert.Equal(2, c.NumIter)
         Assert.NotEqual(20, Math.Round(c.BODu, 2))
+        frm.Dispose()
+
+        ' Fewer points than parameters: the fit runs without an error.
+        frm = OpenReport(Function(t) clsProject.Logistics(t, 20, 0.2, 5), 2)
+        Seeds(frm, 15, 0.05, 0.15, 4, 5)
+        shown = Dialogs.Answering(DialogResult.OK, Sub() c = ChooseFit(frm, "Logistics Fit"))
+        Assert.Empty(shown)
+        Assert.True(c.IsNLFit)
         frm.Dispose()
     End Sub
 
