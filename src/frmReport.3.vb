@@ -70,8 +70,12 @@ Partial Public Class frmReport
             .Add(tpProcedures)
         End With
         With tabDataSeries
-            .TabPages.Item(0) = tpTBOD
-            .TabPages.Item(1) = tpNBOD
+            ' Each page is taken out and added at the end, since Mono's TabPages(i) = page
+            ' fails for a page that the control already holds.
+            For Each tp As TabPage In {tpTBOD, tpNBOD}
+                .TabPages.Remove(tp)
+                .TabPages.Add(tp)
+            Next
         End With
         SetupChartContextMenu(IIf(IsMultiComponent, chtMulti, chtData), False, True)
 
@@ -293,8 +297,8 @@ Partial Public Class frmReport
             Dim PointIndex As Integer = Result.PointIndex
             Dim Distance As Double = Result.Distance
 
-            Dim mouseX As Double = .AxisX.ConvertBack(e.Location.X - .Location.X)
-            Dim mouseY As Double = .AxisY.ConvertBack(e.Location.Y - .Location.Y)
+            Dim mouseX As Double = .AxisX.ConvertBack(e.Location.X)
+            Dim mouseY As Double = .AxisY.ConvertBack(e.Location.Y)
 
             ' Check if the point lies within the axis limits
             If Result.X >= .AxisX.Min AndAlso x <= .AxisX.Max AndAlso
@@ -352,9 +356,11 @@ Partial Public Class frmReport
                     DrawGraph()
                 Case Keys.Delete
                     ' This assumes the series DataSource is a List(Of clsChartData); the cast
-                    ' fails for any other type. Selection is cleared afterwards because the
+                    ' fails for any other type. The point's grid row goes too, since the redraw
+                    ' saves the component from the grid. Selection is cleared afterwards because the
                     ' removed index no longer refers to the same point.
                     CType(.Series.Item(SelectedSeriesIndex).DataSource, List(Of clsChartData)).RemoveAt(SelectedPointIndex)
+                    fgMulti.Rows.Remove(SelectedPointIndex + 1)
                     SetSelected(-1, -1)
                     StatusBarPanelText.Text = ""
                     LoadForm()

@@ -1945,13 +1945,11 @@ Partial Class frmReport
         Me.mnuAdvEnable.Name = "mnuAdvEnable"
         Me.mnuAdvEnable.Size = New System.Drawing.Size(238, 22)
         Me.mnuAdvEnable.Text = "&Enable Interactive Editing"
-        Me.mnuAdvEnable.Visible = False
         '
         'mnuSep7
         '
         Me.mnuSep7.Name = "mnuSep7"
         Me.mnuSep7.Size = New System.Drawing.Size(235, 6)
-        Me.mnuSep7.Visible = False
         '
         'mnuAdvKeep
         '

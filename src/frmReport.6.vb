@@ -190,6 +190,9 @@ Partial Public Class frmReport
                 ' index.
                 .NumComponents -= 1
                 ReDim Preserve .Component(.NumComponents - 1)
+                ' The new last item is selected first: Mono clears the selection when the selected
+                ' item is removed, and the SelectedIndexChanged it raises would reload the form.
+                cboComponent.SelectedIndex = .NumComponents - 1
                 cboComponent.Items.RemoveAt(cboComponent.Items.Count - 1)
                 cboComponent.SelectedIndex = cboComponent.Items.Count - 1
                 LoadForm()

@@ -552,7 +552,7 @@ Partial Public Class frmReport
             ' Column 1 holds elapsed time and column 2 holds BOD.
             Dim BOD As Double = Val(ThisGrid.GetData(ThisGrid.Row, 2))         'return y value (disolved oxygen) from TS grid
             'To what point in which series is the edit grid pointing?
-            Dim hit As C1.Chart.HitTestInfo = cht.HitTest(New Point(CInt(Elapsed), CInt(BOD)), C1.Chart.MeasureOption.XY, -1)
+            Dim hit As C1.Chart.HitTestInfo = cht.HitTest(New Point(CInt(cht.AxisX.Convert(Elapsed)), CInt(cht.AxisY.Convert(BOD))), C1.Chart.MeasureOption.XY, -1)
             SetSelected(cht.Series.IndexOf(hit.Series), hit.PointIndex)
             cht = Nothing
         End If
