@@ -38,6 +38,8 @@ Public Class MyPrintPreviewDialog
         Dim mitemText As String = CType(sender, MenuItem).Text.Replace("...", "").Replace("&", "")
         Select Case mitemText
             Case "Print"
+                ' Under Mono the preview leaves its own controller on the document, which would only preview again.
+                Me.Document.PrintController = New System.Drawing.Printing.StandardPrintController
                 Me.Document.Print()
                 Me.Close()
             Case "Page Setup"

@@ -1502,7 +1502,11 @@ Namespace C1.Win.FlexGrid
         End Sub
 
         Private Sub doc_PrintPage(sender As Object, e As PrintPageEventArgs) Handles doc.PrintPage
-            Dim mb = e.MarginBounds, g = e.Graphics, rows = grid.Rows, cols = grid.Cols
+            ' Mono's libgdiplus puts text on a printer page at 100/72 of its place, so the page is drawn
+            ' on a bitmap (two pixels a unit) and printed as an image.
+            Dim pb = e.PageBounds, bmp As New Bitmap(pb.Width * 2, pb.Height * 2), g = Graphics.FromImage(bmp)
+            g.Clear(Color.White) : g.ScaleTransform(2, 2)
+            Dim mb = e.MarginBounds, rows = grid.Rows, cols = grid.Cols
             Dim cl As New List(Of Integer()), x = 0
             For c = 0 To cols.Count - 1
                 Dim w = If(cols(c).Visible, cols(c).WidthDisplay, 0)
@@ -1534,6 +1538,7 @@ Namespace C1.Win.FlexGrid
             g.Restore(st)
             PrintBand(g, Header, mb, mb.Top - grid.Font.Height - 4)
             PrintBand(g, Footer, mb, mb.Bottom + 4)
+            g.Dispose() : e.Graphics.DrawImage(bmp, pb) : bmp.Dispose()
             pageIndex += 1
             e.HasMorePages = pageIndex < pages.Count
         End Sub
