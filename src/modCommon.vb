@@ -497,7 +497,7 @@ Module modCommon
     Public Sub PrintChart(ByVal ThisCht As Control, ByVal ShowPreview As Boolean)
 
         Dim pd As New System.Drawing.Printing.PrintDocument
-        AddHandler pd.PrintPage, New System.Drawing.Printing.PrintPageEventHandler(AddressOf pd_PrintChart)
+        AddHandler pd.PrintPage, New System.Drawing.Printing.PrintPageEventHandler(AddressOf pd_PrintChartOnBitmap)
 
         ' pd_PrintChart has no other way to reach the chart, so it reads this module field. The
         ' field must be set before any page is printed.
@@ -519,6 +519,20 @@ Module modCommon
             pd.Print()
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Mono's libgdiplus puts text on a printer page at 100/72 of its place, so the page is drawn
+    ''' on a bitmap (two pixels a unit) and printed as an image.
+    ''' </summary>
+    Private Sub pd_PrintChartOnBitmap(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
+        Using bmp As New Bitmap(ev.PageBounds.Width * 2, ev.PageBounds.Height * 2), g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White) : g.ScaleTransform(2, 2)
+            Dim PageArgs As New System.Drawing.Printing.PrintPageEventArgs(g, ev.MarginBounds, ev.PageBounds, ev.PageSettings)
+            pd_PrintChart(sender, PageArgs)
+            ev.Graphics.DrawImage(bmp, ev.PageBounds)
+            ev.HasMorePages = PageArgs.HasMorePages
+        End Using
     End Sub
 
     <DebuggerStepThrough()> _
@@ -614,11 +628,14 @@ Module modCommon
     ''' The FlexChart's picture at the given size, drawn as the chart paints itself.
     ''' </summary>
     Friend Function FlexChartImage(ByVal Chart As C1.Win.Chart.FlexChart, ByVal ImageSize As Size) As Bitmap
-        Dim OldSize As Size = Chart.Size
+        Dim OldSize As Size = Chart.Size, OldDock As DockStyle = Chart.Dock
         Dim bmp As New Bitmap(ImageSize.Width, ImageSize.Height)
+        ' A docked chart would keep the size of its container, so it is undocked while drawn.
+        Chart.Dock = DockStyle.None
         Chart.Size = ImageSize
         Chart.DrawToBitmap(bmp, New Rectangle(Point.Empty, ImageSize))
         Chart.Size = OldSize
+        Chart.Dock = OldDock
         Return bmp
     End Function
 
