@@ -194,6 +194,41 @@ Public Class Issue13_OutputTests
         rep.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' The Graphs tab printed on its own (PrintChart): the page holds the chart and the footer
+    ''' line, and the docked chart keeps its place in the window.
+    ''' </summary>
+    <Fact>
+    Public Sub GraphPrintedOnItsOwnPage()
+        MakeProject()
+        PageSettings = New PageSettings : PrinterSettings = New PrinterSettings
+        Dim frm As New Form With {.Size = New Size(600, 400)}
+        Dim cht As New C1.Win.Chart.FlexChart With {.Dock = DockStyle.Fill}
+        cht.Header.Content = "Laboratory Data"
+        frm.Controls.Add(cht)
+        Dim doc As PrintDocument = Nothing
+        Dialogs.Answering(DialogResult.OK, Sub() PrintChart(cht, True),
+            Function(f)
+                doc = CType(f, MyPrintPreviewDialog).Document
+                Return False
+            End Function)
+        Dim pv As New PreviewPrintController
+        doc.PrintController = pv
+        doc.Print()
+        Dim bmp As New Bitmap(pv.GetPreviewPageInfo()(0).Image)
+        ' The footer line lies below the chart, in the lowest tenth of the page.
+        Dim footer = 0
+        For y = CInt(bmp.Height * 0.88) To CInt(bmp.Height * 0.95)
+            For x = 0 To bmp.Width - 1
+                If bmp.GetPixel(x, y).GetBrightness() < 0.5 Then footer += 1
+            Next
+        Next
+        Assert.True(footer > 20, "no footer line on the graph's page")
+        Assert.Equal(DockStyle.Fill, cht.Dock)
+        Assert.Equal(frm.ClientSize, cht.Size)
+        frm.Dispose()
+    End Sub
+
     ''' <summary>The page setup is kept when the main window closes and read back at the next start.</summary>
     <Fact>
     Public Sub PageSetupKeptForNextStart()
