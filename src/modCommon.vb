@@ -526,11 +526,14 @@ Module modCommon
     ''' on a bitmap (two pixels a unit) and printed as an image.
     ''' </summary>
     Private Sub pd_PrintChartOnBitmap(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
-        Using bmp As New Bitmap(ev.PageBounds.Width * 2, ev.PageBounds.Height * 2), g As Graphics = Graphics.FromImage(bmp)
+        ' Mono gives a landscape page the portrait bounds.
+        Dim Page As Rectangle = ev.PageBounds
+        If ev.PageSettings.Landscape AndAlso Page.Width < Page.Height Then Page = New Rectangle(0, 0, Page.Height, Page.Width)
+        Using bmp As New Bitmap(Page.Width * 2, Page.Height * 2), g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White) : g.ScaleTransform(2, 2)
-            Dim PageArgs As New System.Drawing.Printing.PrintPageEventArgs(g, ev.MarginBounds, ev.PageBounds, ev.PageSettings)
+            Dim PageArgs As New System.Drawing.Printing.PrintPageEventArgs(g, ev.MarginBounds, Page, ev.PageSettings)
             pd_PrintChart(sender, PageArgs)
-            ev.Graphics.DrawImage(bmp, ev.PageBounds)
+            ev.Graphics.DrawImage(bmp, Page)
             ev.HasMorePages = PageArgs.HasMorePages
         End Using
     End Sub

@@ -1504,7 +1504,10 @@ Namespace C1.Win.FlexGrid
         Private Sub doc_PrintPage(sender As Object, e As PrintPageEventArgs) Handles doc.PrintPage
             ' Mono's libgdiplus puts text on a printer page at 100/72 of its place, so the page is drawn
             ' on a bitmap (two pixels a unit) and printed as an image.
-            Dim pb = e.PageBounds, bmp As New Bitmap(pb.Width * 2, pb.Height * 2), g = Graphics.FromImage(bmp)
+            ' Mono gives a landscape page the portrait bounds.
+            Dim pb = e.PageBounds
+            If e.PageSettings.Landscape AndAlso pb.Width < pb.Height Then pb = New Rectangle(pb.X, pb.Y, pb.Height, pb.Width)
+            Dim bmp As New Bitmap(pb.Width * 2, pb.Height * 2), g = Graphics.FromImage(bmp)
             g.Clear(Color.White) : g.ScaleTransform(2, 2)
             Dim mb = e.MarginBounds, rows = grid.Rows, cols = grid.Cols
             Dim cl As New List(Of Integer()), x = 0
