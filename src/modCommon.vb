@@ -497,7 +497,7 @@ Module modCommon
     Public Sub PrintChart(ByVal ThisCht As Control, ByVal ShowPreview As Boolean)
 
         Dim pd As New System.Drawing.Printing.PrintDocument
-        AddHandler pd.PrintPage, New System.Drawing.Printing.PrintPageEventHandler(AddressOf pd_PrintChart)
+        AddHandler pd.PrintPage, New System.Drawing.Printing.PrintPageEventHandler(AddressOf pd_PrintChartOnBitmap)
 
         ' pd_PrintChart has no other way to reach the chart, so it reads this module field. The
         ' field must be set before any page is printed.
@@ -519,6 +519,23 @@ Module modCommon
             pd.Print()
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Mono's libgdiplus puts text on a printer page at 100/72 of its place, so the page is drawn
+    ''' on a bitmap (two pixels a unit) and printed as an image.
+    ''' </summary>
+    Private Sub pd_PrintChartOnBitmap(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
+        ' Mono gives a landscape page the portrait bounds.
+        Dim Page As Rectangle = ev.PageBounds
+        If ev.PageSettings.Landscape AndAlso Page.Width < Page.Height Then Page = New Rectangle(0, 0, Page.Height, Page.Width)
+        Using bmp As New Bitmap(Page.Width * 2, Page.Height * 2), g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White) : g.ScaleTransform(2, 2)
+            Dim PageArgs As New System.Drawing.Printing.PrintPageEventArgs(g, ev.MarginBounds, Page, ev.PageSettings)
+            pd_PrintChart(sender, PageArgs)
+            ev.Graphics.DrawImage(bmp, Page)
+            ev.HasMorePages = PageArgs.HasMorePages
+        End Using
     End Sub
 
     <DebuggerStepThrough()> _
