@@ -631,10 +631,15 @@ Module modCommon
     ''' The FlexChart's picture at the given size, drawn as the chart paints itself.
     ''' </summary>
     Friend Function FlexChartImage(ByVal Chart As C1.Win.Chart.FlexChart, ByVal ImageSize As Size) As Bitmap
-        ' Drawn at the chart's own size, then scaled: a docked chart keeps its size when set.
-        Dim bmp As New Bitmap(Chart.Width, Chart.Height)
-        Chart.DrawToBitmap(bmp, New Rectangle(Point.Empty, Chart.Size))
-        Return New Bitmap(bmp, ImageSize)
+        Dim OldSize As Size = Chart.Size, OldDock As DockStyle = Chart.Dock
+        Dim bmp As New Bitmap(ImageSize.Width, ImageSize.Height)
+        ' A docked chart would keep the size of its container, so it is undocked while drawn.
+        Chart.Dock = DockStyle.None
+        Chart.Size = ImageSize
+        Chart.DrawToBitmap(bmp, New Rectangle(Point.Empty, ImageSize))
+        Chart.Size = OldSize
+        Chart.Dock = OldDock
+        Return bmp
     End Function
 
     ''' <summary>

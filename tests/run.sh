@@ -19,7 +19,7 @@ dotnet build tests/LtBOD.Tests/LtBOD.Tests.vbproj -c Release -nologo -v q
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 out=$(mktemp)
 set +e
-xvfb-run -a mono "$runner" tests/LtBOD.Tests/bin/Release/net48/LtBOD.Tests.dll -noappdomain -parallel none 2>&1 | tee "$out"
+timeout 1200 xvfb-run -a mono "$runner" tests/LtBOD.Tests/bin/Release/net48/LtBOD.Tests.dll -noappdomain -parallel none 2>&1 | tee "$out"
 rc=${PIPESTATUS[0]}
 set -e
 total=$(grep -oP 'Total: \K[0-9]+' "$out" | tail -1)

@@ -44,8 +44,9 @@ Public Class Issue10_GraphsTests
         Project = {MakeTest("Test A", {({15, 8.5, 0, 20}), ({20, 4.0, 8.5, 20}), ({30, 6.0, 0, 20})}, {({15, 2.5, 1.2, 0.2}), ({30, 1.5, 0.4, 1.2})}),
                    MakeTest("Test B", {({1, 8.0, 0, 20}), ({6, 4.8, 0, 21})}, {})}
         NumProjects = 2
-        modLtBod.FileName = ""
+        modLtBod.FileName = "" : FileIsLegacy = False
         main.FillProjectList()
+        GetType(frmMain).GetMethod("EnableMenus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {True})
         GraphOptions(0) = New GraphOptionsStruct With {.AutoX = True, .AutoY = True, .Display_flyovers = True, .Colored_background = True, .Footnote = ""}
         Return main
     End Function
@@ -185,6 +186,12 @@ Public Class Issue10_GraphsTests
     <Fact>
     Public Sub ChartMenuCopiesExportsAndPrints()
         Dim main As frmMain = OpenTwoTests()
+        ' The menu is used on the chart on screen, so the window is shown on the Graphs tab, at a
+        ' size of its own (the saved window size is whatever the last run left).
+        main.Size = New Size(1000, 700)
+        main.Show()
+        main.tabMain.SelectedTab = main.tpGraphs
+        Application.DoEvents()
         ' NO3 of Test B has no points.
         Check(main, {0, 2}, {0, 1})
         Dim items = main.chtData.ContextMenu.MenuItems.Cast(Of MenuItem)().ToList()

@@ -24,7 +24,7 @@ Public Class Issue11_ReportTests
             Next
             .Preferences.EstimateSeeds = False
         End With
-        Project = {p} : NumProjects = 1 : ThisProject = p : FileName = ""
+        Project = {p} : NumProjects = 1 : ThisProject = p : FileName = "" : FileIsLegacy = False
         Dim frm As New frmReport
         frm.ThisProjectNum = 0
         frm.Show()

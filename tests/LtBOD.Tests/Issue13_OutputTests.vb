@@ -237,7 +237,7 @@ Public Class Issue13_OutputTests
         Dim main As New frmMain
         ThisFrmMain = main
         Dialogs.Answering(DialogResult.OK, Sub() main.Initialize())
-        modLtBod.FileName = ""
+        modLtBod.FileName = "" : FileIsLegacy = False
         PageSettings.Margins = New Margins(33, 44, 55, 66) : PageSettings.Landscape = True
         GetType(frmMain).GetMethod("frmMain_Closed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main, EventArgs.Empty})
         main.Dispose()
@@ -245,7 +245,7 @@ Public Class Issue13_OutputTests
         Dim main2 As New frmMain
         ThisFrmMain = main2
         Dialogs.Answering(DialogResult.OK, Sub() main2.Initialize())
-        modLtBod.FileName = ""
+        modLtBod.FileName = "" : FileIsLegacy = False
         Assert.Equal(44, PageSettings.Margins.Right)
         Assert.Equal(66, PageSettings.Margins.Bottom)
         Assert.True(PageSettings.Landscape)

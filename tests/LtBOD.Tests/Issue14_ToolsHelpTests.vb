@@ -79,7 +79,7 @@ Public Class Issue14_ToolsHelpTests
 
         NumOtherProjectFiles = 2
         OtherProjectFiles = {"", a, b}
-        NumProjects = 1
+        NumProjects = 1 : FileIsLegacy = False
         Project = {New clsProject}
         Project(0).ProjectData.Name = "T"
         Assert.Equal(2, NumOtherProjectFiles)

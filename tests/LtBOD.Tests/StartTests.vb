@@ -11,7 +11,7 @@ Public Class StartTests
         Dim main As New frmMain
         ThisFrmMain = main
         Dialogs.Answering(DialogResult.OK, Sub() main.Initialize())
-        modLtBod.FileName = ""
+        modLtBod.FileName = "" : FileIsLegacy = False
         Assert.Equal(1, main.tabMain.TabPages.Count)
         Assert.Same(main.tpInformation, main.tabMain.TabPages(0))
         Assert.False(main.msFileSave.Enabled)
