@@ -394,30 +394,18 @@ Namespace C1.Win.FlexGrid
         End Property
     End Class
 
-    Public Class RowCollection
-        Private ReadOnly grid As C1FlexGridBase
-        Friend ReadOnly List As New List(Of Row)
-        Private _fixed As Integer = 1, _size As Integer = 18
+    ''' <summary>What the rows and the columns share: the list, the fixed count and the default size.</summary>
+    Public MustInherit Class GridLineCollection(Of T)
+        Protected ReadOnly grid As C1FlexGridBase
+        Friend ReadOnly List As New List(Of T)
+        Protected _fixed As Integer = 1, _size As Integer
 
-        Friend Sub New(grid As C1FlexGridBase)
+        Friend Sub New(grid As C1FlexGridBase, size As Integer)
             Me.grid = grid
+            _size = size
         End Sub
 
-        ''' <summary>Setting it adds empty rows at the bottom or drops the last ones.</summary>
-        Public Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-            Set(value As Integer)
-                value = Math.Max(0, value)
-                While List.Count < value
-                    List.Add(New Row(grid))
-                End While
-                If List.Count > value Then List.RemoveRange(value, List.Count - value)
-                _fixed = Math.Min(_fixed, value)
-                grid.Changed()
-            End Set
-        End Property
+        Public MustOverride Property Count As Integer
 
         Public Property Fixed As Integer
             Get
@@ -438,10 +426,34 @@ Namespace C1.Win.FlexGrid
             End Set
         End Property
 
-        Default Public ReadOnly Property Item(index As Integer) As Row
+        Default Public ReadOnly Property Item(index As Integer) As T
             Get
                 Return List(index)
             End Get
+        End Property
+    End Class
+
+    Public Class RowCollection
+        Inherits GridLineCollection(Of Row)
+
+        Friend Sub New(grid As C1FlexGridBase)
+            MyBase.New(grid, 18)
+        End Sub
+
+        ''' <summary>Setting it adds empty rows at the bottom or drops the last ones.</summary>
+        Public Overrides Property Count As Integer
+            Get
+                Return List.Count
+            End Get
+            Set(value As Integer)
+                value = Math.Max(0, value)
+                While List.Count < value
+                    List.Add(New Row(grid))
+                End While
+                If List.Count > value Then List.RemoveRange(value, List.Count - value)
+                _fixed = Math.Min(_fixed, value)
+                grid.Changed()
+            End Set
         End Property
 
         Public Function Add() As Row
@@ -457,16 +469,14 @@ Namespace C1.Win.FlexGrid
     End Class
 
     Public Class ColumnCollection
-        Private ReadOnly grid As C1FlexGridBase
-        Friend ReadOnly List As New List(Of Column)
-        Private _fixed As Integer = 1, _size As Integer = 75
+        Inherits GridLineCollection(Of Column)
 
         Friend Sub New(grid As C1FlexGridBase)
-            Me.grid = grid
+            MyBase.New(grid, 75)
         End Sub
 
         ''' <summary>Setting it adds empty columns at the right or drops the last ones with their cells.</summary>
-        Public Property Count As Integer
+        Public Overrides Property Count As Integer
             Get
                 Return List.Count
             End Get
@@ -491,31 +501,6 @@ Namespace C1.Win.FlexGrid
                 _fixed = Math.Min(_fixed, value)
                 grid.Changed()
             End Set
-        End Property
-
-        Public Property Fixed As Integer
-            Get
-                Return _fixed
-            End Get
-            Set(value As Integer)
-                If value > List.Count Then Count = value
-                _fixed = Math.Max(0, value) : grid.Changed()
-            End Set
-        End Property
-
-        Public Property DefaultSize As Integer
-            Get
-                Return _size
-            End Get
-            Set(value As Integer)
-                _size = value : grid.Invalidate()
-            End Set
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As Column
-            Get
-                Return List(index)
-            End Get
         End Property
     End Class
 
