@@ -56,7 +56,9 @@ Public Class DataSlider
     Private Sub SetTextBoxSize()
         Dim G As Graphics
         If m_TextFormat IsNot Nothing Then
-            G = TextBox.CreateGraphics
+            ' A screen Graphics measures as the box's own would, without making the box's window
+            ' before its parent has one (Mono never moves such a window into its parent).
+            G = Graphics.FromHwnd(IntPtr.Zero)
             TextBox.Width = CInt(G.MeasureString("00.000", TextBox.Font).Width * 1.2)
             ' The box is widened so the formatted minimum and maximum both fit, with 20% spare.
             TextBox.Width = CInt(Max(New Double() {TextBox.Width, G.MeasureString(String.Format(m_TextFormat, TrackBar.Minimum / TrackbarMult), TextBox.Font).Width * 1.2}))

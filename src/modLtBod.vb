@@ -85,6 +85,11 @@ Module modLtBod
     ''' <remarks></remarks>
     Friend Sub Main()
 
+        ' Mono's Form would rescale each form at load by its own font's measure against the
+        ' designer's AutoScaleBaseSize, by a different ratio in width and height; this keeps the
+        ' forms as designed (Windows does not read the variable).
+        Environment.SetEnvironmentVariable("MONO_MWF_SCALING", "disable")
+
         'Set error handler
         If Not Debugger.IsAttached Then
             ' The handler is added only without a debugger, so unhandled UI exceptions still break
