@@ -261,6 +261,7 @@ Partial Class frmMain
         '
         Me.HelpProvider.SetHelpString(Me.StatusBar1, "The status bar displays the project name and number of tests in the current projec" & _
         "t.")
+        Me.StatusBar1.AutoSize = False 'Mono sizes an auto-sized strip by its label, 5 pixels while the label is empty
         Me.StatusBar1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusBarPanelText, Me.StatusBarPanelProgress})
         Me.StatusBar1.Location = New System.Drawing.Point(0, 488)
         Me.StatusBar1.Name = "StatusBar1"
