@@ -350,8 +350,7 @@ Public Class frmPrint
                     End If
 
                     .ClipSeparators = vbTab & "|"
-                    ' Starts at row 1, so row 0 is left out of the text file.
-                    .Select(1, 0, .Rows.Count - 1, .Cols.Count - 1)
+                    .Select(0, 0, .Rows.Count - 1, .Cols.Count - 1)
                     fileNumber = FreeFile()
                     FileOpen(fileNumber, str, OpenMode.Output, OpenAccess.Write)
                     ' Carriage returns inside cells become spaces so that each | ends exactly one

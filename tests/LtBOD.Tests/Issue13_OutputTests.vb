@@ -28,7 +28,7 @@ Public Class Issue13_OutputTests
     End Function
 
     ''' <summary>Answers a save dialog with the file name given.</summary>
-    Private Shared Function SaveTo(path As String) As Func(Of Form, Boolean)
+    Friend Shared Function SaveTo(path As String) As Func(Of Form, Boolean)
         Return Function(f)
                    Dim all = AllControls(f)
                    Dim save = all.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Save")
