@@ -13,7 +13,9 @@ if [ -n "$need" ]; then
 fi
 # Printing under Mono needs an installed printer: CUPS's PDF printer stands in for the device.
 pgrep -x cupsd >/dev/null || cupsd
-lpstat -d 2>/dev/null | grep -q PDF || { sleep 1; lpadmin -p PDF -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd -E 2>/dev/null; lpadmin -d PDF; }
+for i in $(seq 40); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 0.5; done
+lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd -E 2>/dev/null
+lpadmin -d PDF
 export MONO_IOMAP=all
 dotnet build tests/LtBOD.Tests/LtBOD.Tests.vbproj -c Release -nologo -v q
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
