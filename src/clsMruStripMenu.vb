@@ -10,7 +10,6 @@ Public Class clsMruStripMenu
 
     Public Delegate Sub ClickedHandler(ByVal Number As Integer, ByVal FileName As String)
 
-    Private Const VBSettingsKey As String = "Software\VB and VBA Program Settings\"
     Private Const Section As String = "Recent Files"
 
     Private mMenu As ToolStripMenuItem
@@ -21,18 +20,14 @@ Public Class clsMruStripMenu
 
     ''' <summary>
     ''' RegistryKeyName is the key SaveSetting uses for an application ("Software\VB and VBA
-    ''' Program Settings\AppName"); its AppName part names the settings. Registry keys ignore
-    ''' case, so a name that differs from REGAPP only in case is taken as REGAPP.
+    ''' Program Settings\AppName"); its AppName part names the settings (registry keys ignore
+    ''' case, so "LtBod" is REGAPP's key).
     ''' </summary>
     Public Sub New(ByVal RecentFileMenuItem As ToolStripMenuItem, ByVal Clicked As ClickedHandler, ByVal RegistryKeyName As String, ByVal MaxEntries As Integer)
         mMenu = RecentFileMenuItem
         mClicked = Clicked
         mMaxEntries = Math.Max(1, MaxEntries)
-        mAppName = REGAPP
-        If RegistryKeyName.StartsWith(VBSettingsKey, StringComparison.OrdinalIgnoreCase) Then
-            Dim s As String = RegistryKeyName.Substring(VBSettingsKey.Length).Split("\"c)(0)
-            If s <> "" And String.Compare(s, REGAPP, True) <> 0 Then mAppName = s
-        End If
+        mAppName = RegistryKeyName.Substring(RegistryKeyName.LastIndexOf("\"c) + 1)
         ShowFiles()
     End Sub
 

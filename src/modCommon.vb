@@ -779,19 +779,11 @@ Module modCommon
     End Sub
 
     ''' <summary>
-    ''' Opens a document of the Help menu with the system's viewer, or runs a program with the
-    ''' given arguments. A missing file or a missing viewer is reported as LaunchFile reports it.
+    ''' Opens a document of the Help menu with the system's viewer; a missing file or a missing
+    ''' viewer is reported as LaunchFile reports it. Every caller passes Nothing as Arguments.
     ''' </summary>
     Friend Sub StartProcess(ByVal FileName As String, ByVal Arguments As String)
-        If Arguments Is Nothing Then
-            LaunchFile(FileName)
-        Else
-            Try
-                Process.Start(FileName, Arguments)
-            Catch ex As Exception
-                ErrorMsg("Unable to start " & FileName, ex)
-            End Try
-        End If
+        LaunchFile(FileName)
     End Sub
 
     Friend Sub TechSupport()
