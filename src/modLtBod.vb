@@ -628,7 +628,7 @@ Module modLtBod
                 StartProcess(Introduction, Nothing)
             ElseIf Caption Like "*Specifications*" Then
                 StartProcess(ManualFileTALVONOR, Nothing)
-            ElseIf Caption Like "*(TALVONOR)*" Then
+            ElseIf Caption Like "*(TALVONOR)*" OrElse Caption Like "Amplified*" Then
                 StartProcess(ManualFileEPA, Nothing)
             ElseIf Caption Like "*Standard Methods*" Then
                 StartProcess(ManualFileStdMethods, Nothing)

@@ -118,14 +118,27 @@ Public Class Issue14_ToolsHelpTests
         File.WriteAllText(Path.Combine(d, "Version History.txt"), "v")
         Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
         Try
+            Dim opened = Function()
+                             For i As Integer = 1 To 100
+                                 If File.Exists(log) AndAlso New FileInfo(log).Length > 0 Then Exit For
+                                 Threading.Thread.Sleep(50)
+                             Next
+                             Dim text = File.ReadAllText(log).Trim()
+                             File.Delete(log)
+                             Return text
+                         End Function
             Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
             VersionFile = d & "\Version History.txt"
             Dialogs.Answering(DialogResult.OK, Sub() HelpMenu("&Version History...", Nothing))
-            For i As Integer = 1 To 100
-                If File.Exists(log) Then Exit For
-                Threading.Thread.Sleep(50)
+            Assert.Equal(Path.Combine(d, "Version History.txt"), opened())
+
+            ' Amplified LtBod Test Method, from both windows' Help menus: the help folder's document.
+            Dim helpDir = Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "help")
+            ManualFileEPA = helpDir & "\LtBod TALVONOR.pdf"
+            For Each item In {New frmMain().msHelpAmplified, New frmReport().msHelpAmplified}
+                Dialogs.Answering(DialogResult.OK, Sub() item.PerformClick())
+                Assert.Equal(Path.Combine(helpDir, "LtBod TALVONOR.pdf"), opened())
             Next
-            Assert.Equal(Path.Combine(d, "Version History.txt"), File.ReadAllText(log).Trim())
 
             Environment.SetEnvironmentVariable("PATH", d)
             Dim msgs = Dialogs.Answering(DialogResult.OK, Sub() HelpMenu("&Version History...", Nothing))
