@@ -745,7 +745,7 @@ Public Class MyFlexGrid
                 dlg = Nothing
 
             ElseIf Caption = "Print" Then
-                PrintChart(ContextMenuCht.SourceControl, True)
+                modCommon.PrintChart(ContextMenuCht.SourceControl, True)
 
             ElseIf Caption Like "*Spreadsheet*" Then
                 HideChart()

@@ -16,6 +16,9 @@ Public Class MyPrintPreviewDialog
         ' This lets the form see Escape before the focused control does.
         Me.KeyPreview = True
         AddHandler Me.Closed, AddressOf SavePosition
+        ' Mono's ShowDialog keeps the last showing's result, so the Retry of a Page Setup would
+        ' show the preview again after each later Print or Close.
+        AddHandler Me.VisibleChanged, Sub() If Visible Then DialogResult = System.Windows.Forms.DialogResult.None
         Text = "DalreVik Print Preview"
         ' Zoom is set before AutoZoom because setting Zoom turns AutoZoom off. With no saved
         ' settings, the defaults are 1 (100%) and True.

@@ -526,12 +526,14 @@ Module modCommon
     ''' on a bitmap (two pixels a unit) and printed as an image.
     ''' </summary>
     Private Sub pd_PrintChartOnBitmap(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
-        ' Mono gives a landscape page the portrait bounds.
-        Dim Page As Rectangle = ev.PageBounds
+        ' Mono gives a landscape page the portrait bounds, and margin bounds laid out for the
+        ' portrait sheet, so the margin box is taken from the page and its margins.
+        Dim Page As Rectangle = ev.PageBounds, M As System.Drawing.Printing.Margins = ev.PageSettings.Margins
         If ev.PageSettings.Landscape AndAlso Page.Width < Page.Height Then Page = New Rectangle(0, 0, Page.Height, Page.Width)
+        Dim MarginBox As New Rectangle(M.Left, M.Top, Page.Width - M.Left - M.Right, Page.Height - M.Top - M.Bottom)
         Using bmp As New Bitmap(Page.Width * 2, Page.Height * 2), g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White) : g.ScaleTransform(2, 2)
-            Dim PageArgs As New System.Drawing.Printing.PrintPageEventArgs(g, ev.MarginBounds, Page, ev.PageSettings)
+            Dim PageArgs As New System.Drawing.Printing.PrintPageEventArgs(g, MarginBox, Page, ev.PageSettings)
             pd_PrintChart(sender, PageArgs)
             ev.Graphics.DrawImage(bmp, Page)
             ev.HasMorePages = PageArgs.HasMorePages

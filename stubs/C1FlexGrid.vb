@@ -1494,12 +1494,14 @@ Namespace C1.Win.FlexGrid
         Private Sub doc_PrintPage(sender As Object, e As PrintPageEventArgs) Handles doc.PrintPage
             ' Mono's libgdiplus puts text on a printer page at 100/72 of its place, so the page is drawn
             ' on a bitmap (two pixels a unit) and printed as an image.
-            ' Mono gives a landscape page the portrait bounds.
-            Dim pb = e.PageBounds
+            ' Mono gives a landscape page the portrait bounds, and margin bounds laid out for the
+            ' portrait sheet, so the margin box is taken from the page and its margins.
+            Dim pb = e.PageBounds, m = e.PageSettings.Margins
             If e.PageSettings.Landscape AndAlso pb.Width < pb.Height Then pb = New Rectangle(pb.X, pb.Y, pb.Height, pb.Width)
             Dim bmp As New Bitmap(pb.Width * 2, pb.Height * 2), g = Graphics.FromImage(bmp)
             g.Clear(Color.White) : g.ScaleTransform(2, 2)
-            Dim mb = e.MarginBounds, rows = grid.Rows, cols = grid.Cols
+            Dim mb As New Rectangle(pb.X + m.Left, pb.Y + m.Top, pb.Width - m.Left - m.Right, pb.Height - m.Top - m.Bottom)
+            Dim rows = grid.Rows, cols = grid.Cols
             Dim cl As New List(Of Integer()), x = 0
             For c = 0 To cols.Count - 1
                 Dim w = If(cols(c).Visible, cols(c).WidthDisplay, 0)

@@ -157,51 +157,77 @@ Public Class Issue13_OutputTests
         File.Delete(xls)
     End Sub
 
+    ''' <summary>Gives the printed page a landscape sheet of the paper's size to draw on.</summary>
+    Private Class LandscapeSheet
+        Inherits PrintController
+        Friend Page As Bitmap
+        Public Overrides Function OnStartPage(document As PrintDocument, e As PrintPageEventArgs) As Graphics
+            Dim p = e.PageSettings.PaperSize
+            Page = New Bitmap(Math.Max(p.Width, p.Height), Math.Min(p.Width, p.Height))
+            Dim g = Graphics.FromImage(Page)
+            g.Clear(Color.White)
+            Return g
+        End Function
+    End Class
+
     ''' <summary>
     ''' Print Preview and Print: the report's page follows File > Page Setup (margins,
-    ''' orientation); the page sent to the printer carries the grid's text, and the footer.
+    ''' orientation); the preview's Page Setup shows it again, and its Print then closes it; the
+    ''' landscape page with a wide left margin keeps its footer inside the right margin.
     ''' </summary>
     <Fact>
     Public Sub PreviewAndPrintFollowPageSetup()
         PageSettings = New PageSettings : PrinterSettings = New PrinterSettings
-        PageSettings.Landscape = True : PageSettings.Margins = New Margins(40, 40, 60, 80)
+        PageSettings.Landscape = True : PageSettings.Margins = New Margins(157, 40, 60, 80)
         Dim rep As New frmPrint
         rep.Initialize(True)
         rep.AddGridContents("Section heading", "~Name:~Value 12.5|", 1, 2)
-        Dim doc As PrintDocument = Nothing
+        Dim doc As PrintDocument = Nothing, shown = 0, lastHandle = IntPtr.Zero
         Dialogs.Answering(DialogResult.OK, Sub() rep.Print(enumOutput.outputPreview),
             Function(f)
-                doc = CType(f, MyPrintPreviewDialog).Document
-                Return False
+                Dim dlg = TryCast(f, MyPrintPreviewDialog)
+                If dlg Is Nothing Then Return False
+                If dlg.Handle = lastHandle Then Return True
+                lastHandle = dlg.Handle : shown += 1 : doc = dlg.Document
+                Dim item = If(shown = 1, "&Page Setup...", If(shown = 2, "&Print", Nothing))
+                If item Is Nothing Then dlg.DialogResult = DialogResult.Cancel Else dlg.BeginInvoke(Sub() dlg.mnuPreview_Click(New MenuItem(item), EventArgs.Empty))
+                Return True
             End Function)
+        Assert.Equal(2, shown)
         Assert.True(doc.DefaultPageSettings.Landscape)
         Assert.Equal(80, doc.DefaultPageSettings.Margins.Bottom)
 
-        ' Print: the page as the printer gets it.
-        Dim pv As New PreviewPrintController
-        rep.fgPrint.PrintParameters.PrintDocument.PrintController = pv
+        ' Print: the page as the printer gets it. The footer's page number ends at the right margin.
+        Dim sheet As New LandscapeSheet
+        rep.fgPrint.PrintParameters.PrintDocument.PrintController = sheet
         rep.Print(enumOutput.outputPrint)
-        Dim pages = pv.GetPreviewPageInfo()
-        Assert.Single(pages)
-        Dim bmp As New Bitmap(pages(0).Image)
-        Dim dark = 0
-        For y = 0 To bmp.Height - 1 Step 2
-            For x = 0 To bmp.Width - 1 Step 2
-                If bmp.GetPixel(x, y).GetBrightness() < 0.5 Then dark += 1
-            Next
-        Next
-        Assert.True(dark > 50, "no text on the printed page")
+        Dim bmp = sheet.Page, right = bmp.Width - 40, footerTop = bmp.Height - 80
+        Assert.True(Dark(bmp, 157, right, 60, footerTop) > 50, "no text on the printed page")
+        Assert.True(Dark(bmp, right - 100, right, footerTop, footerTop + 25) > 0, "no page number at the right margin")
+        Assert.Equal(0, Dark(bmp, right + 2, bmp.Width - 1, 0, bmp.Height - 1))
         rep.Dispose()
     End Sub
 
+    ''' <summary>The dark pixels of a page in the box given.</summary>
+    Private Shared Function Dark(bmp As Bitmap, x0 As Integer, x1 As Integer, y0 As Integer, y1 As Integer) As Integer
+        Dim n = 0
+        For y = y0 To y1
+            For x = x0 To x1
+                If bmp.GetPixel(x, y).GetBrightness() < 0.5 Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
     ''' <summary>
-    ''' The Graphs tab printed on its own (PrintChart): the page holds the chart and the footer
-    ''' line, and the docked chart keeps its place in the window.
+    ''' The Graphs tab printed on its own (PrintChart): the landscape page holds the chart and the
+    ''' footer line inside its margins, and the docked chart keeps its place in the window.
     ''' </summary>
     <Fact>
     Public Sub GraphPrintedOnItsOwnPage()
         MakeProject()
         PageSettings = New PageSettings : PrinterSettings = New PrinterSettings
+        PageSettings.Landscape = True : PageSettings.Margins = New Margins(157, 40, 60, 80)
         Dim frm As New Form With {.Size = New Size(600, 400)}
         Dim cht As New C1.Win.Chart.FlexChart With {.Dock = DockStyle.Fill}
         cht.Header.Content = "Laboratory Data"
@@ -212,18 +238,14 @@ Public Class Issue13_OutputTests
                 doc = CType(f, MyPrintPreviewDialog).Document
                 Return False
             End Function)
-        Dim pv As New PreviewPrintController
-        doc.PrintController = pv
+        Dim sheet As New LandscapeSheet
+        doc.PrintController = sheet
         doc.Print()
-        Dim bmp As New Bitmap(pv.GetPreviewPageInfo()(0).Image)
-        ' The footer line lies below the chart, in the lowest tenth of the page.
-        Dim footer = 0
-        For y = CInt(bmp.Height * 0.88) To CInt(bmp.Height * 0.95)
-            For x = 0 To bmp.Width - 1
-                If bmp.GetPixel(x, y).GetBrightness() < 0.5 Then footer += 1
-            Next
-        Next
-        Assert.True(footer > 20, "no footer line on the graph's page")
+        ' The footer line lies below the chart, its page number ending at the right margin.
+        Dim bmp = sheet.Page, right = bmp.Width - 40, footerTop = bmp.Height - 80
+        Assert.True(Dark(bmp, 157, right, footerTop, footerTop + 25) > 20, "no footer line on the graph's page")
+        Assert.True(Dark(bmp, right - 100, right, footerTop, footerTop + 25) > 0, "no page number at the right margin")
+        Assert.Equal(0, Dark(bmp, right + 2, bmp.Width - 1, 0, bmp.Height - 1))
         Assert.Equal(DockStyle.Fill, cht.Dock)
         Assert.Equal(frm.ClientSize, cht.Size)
         frm.Dispose()
