@@ -82,12 +82,20 @@ Public Class DataSlider
         Get
             ' This reads the text, not the slider, so an out-of-range typed value is returned
             ' unclamped.
-            Return Val(TextBox.Text)
+            Return ParseText()
         End Get
         Set(ByVal Value As Double)
             TextBox.Text = String.Format(m_TextFormat, Value)
         End Set
     End Property
+
+    Private Function ParseText() As Double
+        Dim D As Double
+        If Double.TryParse(TextBox.Text, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.CurrentCulture, D) Then
+            Return D
+        End If
+        Return Val(TextBox.Text)
+    End Function
 
     Public Sub Initialize(ByVal LabelText As String, ByVal TextFormat As String, ByVal Value As Double, ByVal Minimum As Double, ByVal Maximum As Double, ByVal SmallChange As Double)
         Label.Text = LabelText
@@ -114,7 +122,7 @@ Public Class DataSlider
     Private Sub TextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox.TextChanged
         ' Typed text is clamped into the slider range, but the text itself is left as typed. Val
         ' gives 0 when the text has no leading number.
-        TrackBar.Value = CInt(Min(New Double() {TrackBar.Maximum, Max(New Double() {TrackBar.Minimum, Val(TextBox.Text) * TrackbarMult})}))
+        TrackBar.Value = CInt(Min(New Double() {TrackBar.Maximum, Max(New Double() {TrackBar.Minimum, ParseText() * TrackbarMult})}))
         ' This is raised for every text change, including those made in code through Value or
         ' Initialize.
         RaiseEvent ValueChanged(Me, New System.EventArgs)
