@@ -23,6 +23,12 @@ Public Class MyFlexGrid
 
     End Sub
 
+    Private Function MeasureText(ByVal Text As String, ByVal Fnt As Font) As SizeF
+        Using g As Graphics = Me.CreateGraphics
+            Return g.MeasureString(Text, Fnt)
+        End Using
+    End Function
+
     ''' <summary>
     ''' Columns are separated by "~", and "|" inside a heading becomes a line break. Any existing
     ''' data rows are removed.
@@ -38,7 +44,7 @@ Public Class MyFlexGrid
         Me.Rows.Count = 1
         Me.Rows.Fixed = 1
         ' The header height allows two lines of text plus 10%.
-        Me.Rows(0).HeightDisplay = Me.CreateGraphics.MeasureString("A" & vbLf & "B", Me.Font).Height * 1.1
+        Me.Rows(0).HeightDisplay = MeasureText("A" & vbLf & "B", Me.Font).Height * 1.1
 
         sty = Me.Styles.Add("Hdr")
         sty.WordWrap = True
@@ -47,10 +53,10 @@ Public Class MyFlexGrid
         Me.Rows(0).Style = sty
         Me.Rows(0).StyleFixed = sty
 
-        Me.Cols(0).WidthDisplay = Me.CreateGraphics.MeasureString("Branch", sty.Font).Width * 1.1
+        Me.Cols(0).WidthDisplay = MeasureText("Branch", sty.Font).Width * 1.1
         Me.Cols(0).TextAlign = TextAlignEnum.CenterCenter
         ' Column 1 is sized for about 25 characters of normal text.
-        If Me.Cols.Count > 1 Then Me.Cols(1).WidthDisplay = Me.CreateGraphics.MeasureString("1234567890123456789012345", Me.Styles.Normal.Font).Width * 1.1
+        If Me.Cols.Count > 1 Then Me.Cols(1).WidthDisplay = MeasureText("1234567890123456789012345", Me.Styles.Normal.Font).Width * 1.1
 
         For i As Integer = 0 To Me.Cols.Count - 1
             Me(0, i) = Values(i).Replace("|", vbLf)
@@ -220,12 +226,12 @@ Public Class MyFlexGrid
             ' first columns and the extra fixed column.
             If sItem(0) Like "Reach*" Or sItem(0) Like "Branch*" Or sItem(0) Like "Segment*" Or sItem(0) Like "Section*" Or sItem(0) Like "Data*" Or sItem(0) Like "WTF*" Or sItem(0) Like "O2*" Then
                 Me.Cols.Fixed = IIf(Me.Name = "fgSections", 1, 2)
-                Me.Cols(0).WidthDisplay = Me.CreateGraphics.MeasureString("Segment", Me.Styles.Normal.Font).Width * 1.1
-                Me.Cols(1).WidthDisplay = Me.CreateGraphics.MeasureString("1234567890123456789012345", Me.Styles.Normal.Font).Width * 1.1
+                Me.Cols(0).WidthDisplay = MeasureText("Segment", Me.Styles.Normal.Font).Width * 1.1
+                Me.Cols(1).WidthDisplay = MeasureText("1234567890123456789012345", Me.Styles.Normal.Font).Width * 1.1
                 Me.Cols(0).TextAlign = TextAlignEnum.CenterCenter
             End If
 
-            Me.Rows(0).HeightDisplay = Me.CreateGraphics.MeasureString("Line 1" & vbLf & "Line 2", Me.Styles.Normal.Font).Height * 1.1
+            Me.Rows(0).HeightDisplay = MeasureText("Line 1" & vbLf & "Line 2", Me.Styles.Normal.Font).Height * 1.1
 
             If Me.Rows.Count > Me.Rows.Fixed Then Me.Row = Me.Rows.Fixed
             Me.Col = Me.Cols.Fixed
@@ -436,8 +442,8 @@ Public Class MyFlexGrid
                                 If c > .Cols.Count - 1 Then Exit Sub
                             End If
                         End If
-                        For iRow As Integer = r To .Rows.Count - 1
-                            For iCol As Integer = c To .Cols.Count - 1
+                        For iCol As Integer = c To .Cols.Count - 1
+                            For iRow As Integer = CInt(IIf(iCol = c, r, .Rows.Fixed)) To .Rows.Count - 1
                                 If UCase(.Item(iRow, iCol)) Like UCase(strSearch) Then
                                     .Select(iRow, iCol, True)
                                     Exit Sub
@@ -551,9 +557,9 @@ Public Class MyFlexGrid
                         .Rows.Count = .Rows.Count + iRows
                         ' Copying runs bottom-up so that no source row is overwritten before it is
                         ' moved. Only cell values move; styles stay with their row index.
-                        For r As Integer = .Rows.Count - 1 To .Row Step -1
+                        For r As Integer = .Rows.Count - 1 To .Selection.TopRow Step -1
                             For c As Integer = 0 To .Cols.Count - 1
-                                If r > .Row + iRows - 1 Then
+                                If r > .Selection.TopRow + iRows - 1 Then
                                     .Item(r, c) = .Item(r - iRows, c)
                                 Else
                                     .Item(r, c) = Nothing
@@ -564,7 +570,7 @@ Public Class MyFlexGrid
                         Dim iRows As Integer = .Selection.BottomRow - .Selection.TopRow + 1
                         ' Rows are shifted up top-down before the grid is truncated, so the last
                         ' iRows rows are dropped after their values have been copied.
-                        For r As Integer = .Row To .Rows.Count - 1 - iRows
+                        For r As Integer = .Selection.TopRow To .Rows.Count - 1 - iRows
                             For c As Integer = 0 To .Cols.Count - 1
                                 .Item(r, c) = .Item(r + iRows, c)
                             Next
@@ -791,10 +797,12 @@ Public Class MyFlexGrid
             ' The preview is reopened for as long as it returns Retry.
             Do
             Loop Until dlg.ShowDialog() <> DialogResult.Retry
+            dlg.Dispose()
             dlg = Nothing
         Else
             pd.Print()
         End If
+        pd.Dispose()
 
     End Sub
 
@@ -850,6 +858,8 @@ Public Class MyFlexGrid
         cht.Style.Border.BorderStyle = C1.Win.C1Chart.BorderStyleEnum.NoBorders
         cht.Draw(ev.Graphics, rclDrawBounds)
         cht.Style.Border.BorderStyle = bs
+
+        fntPrintFont.Dispose()
 
         ' The output is always a single page.
         ev.HasMorePages = False
