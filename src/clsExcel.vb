@@ -145,8 +145,8 @@ Public Class clsExcel
 		Chart.SizeWithWindow = True
 		' Charts.Add can plot the current selection, such as the range just pasted. Removing those
 		' series leaves only the series added by the export.
-		For Each s As Excel.Series In Chart.SeriesCollection
-			s.Delete()
+		For i As Integer = Chart.SeriesCollection.Count To 1 Step -1
+			Chart.SeriesCollection(i).Delete()
 		Next
 		Chart.Activate()
 	End Sub
@@ -175,6 +175,7 @@ Public Class clsExcel
 			End With
 			AddChart(SheetNamePrefix & IIf(SheetNamePrefix = "", "", " ") & "Chart")
 			With .ChartGroups(0).ChartData
+				Dim ExcelIndex(.SeriesList.Count - 1) As Integer
 				For i As Integer = 0 To .SeriesList.Count - 1
 					With .SeriesList(i)
 						Dim IsOk As Boolean = False
@@ -185,6 +186,7 @@ Public Class clsExcel
 						Next
 						If IsOk Then
 							Dim ser As Excel.Series = CType(Chart.SeriesCollection.newseries, Excel.Series)
+							ExcelIndex(i) = Chart.SeriesCollection.Count
 							ser.Name = .Label
 							' The ranges start at row 2 so the label row is not plotted.
 							ser.XValues = Sheet.Range(RangeRef(2, i * 3 + 1, .X.Length + 1, i * 3 + 1))
@@ -248,7 +250,7 @@ Public Class clsExcel
 								' ToWin32 packs the colour as red + green*256 + blue*65536, the
 								' order Excel's Color expects. For example, pure red gives 255.
 								ser.Border.Color = ColorTranslator.ToWin32(.LineStyle.Color)
-								ser.Border.LineStyle = .LineStyle.Pattern
+								ser.Border.LineStyle = ExcelLineStyle(.LineStyle.Pattern)
 								ser.Border.Weight = .LineStyle.Thickness
 							End If
 						End If
@@ -260,13 +262,15 @@ Public Class clsExcel
 					For Each L As C1.Win.C1Chart.Label In C1Chart.ChartLabels.LabelsCollection
 						If L.AttachMethod = C1.Win.C1Chart.AttachMethodEnum.DataIndex Then
 							With L.AttachMethodData
-								' Excel numbers series from 1 in the order they were added. This
-								' lines up with the C1 series index only while no earlier series
-								' was skipped as all holes.
-								Dim pts As Excel.Points = CType(Chart.SeriesCollection(.SeriesIndex + 1).Points, Excel.Points)
-								' Excel point indices start at 1; C1 point indices start at 0.
-								pts.Item(.PointIndex + 1).HasDataLabel = True
-								pts.Item(.PointIndex + 1).DataLabel.Text = L.Text
+								' Excel numbers series from 1 in the order they were added.
+								' ExcelIndex holds that number for each C1 series, or 0 when the
+								' series was skipped as all holes.
+								If ExcelIndex(.SeriesIndex) > 0 Then
+									Dim pts As Excel.Points = CType(Chart.SeriesCollection(ExcelIndex(.SeriesIndex)).Points, Excel.Points)
+									' Excel point indices start at 1; C1 point indices start at 0.
+									pts.Item(.PointIndex + 1).HasDataLabel = True
+									pts.Item(.PointIndex + 1).DataLabel.Text = L.Text
+								End If
 							End With
 						End If
 					Next
@@ -285,7 +289,7 @@ Public Class clsExcel
 					xa.HasMinorGridlines = .GridMinor.Visible
 					If .GridMajor.Visible Then
 						If .GridMajor.Pattern = C1.Win.C1Chart.LinePatternEnum.Dash Then
-							xa.MajorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDot
+							xa.MajorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDash
 						ElseIf .GridMajor.Pattern = C1.Win.C1Chart.LinePatternEnum.DashDot Then
 							xa.MajorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDashDot
 						ElseIf .GridMajor.Pattern = C1.Win.C1Chart.LinePatternEnum.DashDotDot Then
@@ -302,7 +306,7 @@ Public Class clsExcel
 					End If
 					If .GridMinor.Visible Then
 						If .GridMinor.Pattern = C1.Win.C1Chart.LinePatternEnum.Dash Then
-							xa.MinorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDot
+							xa.MinorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDash
 						ElseIf .GridMinor.Pattern = C1.Win.C1Chart.LinePatternEnum.DashDot Then
 							xa.MinorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDashDot
 						ElseIf .GridMinor.Pattern = C1.Win.C1Chart.LinePatternEnum.DashDotDot Then
@@ -337,7 +341,7 @@ Public Class clsExcel
 					ElseIf .TickMinor = C1.Win.C1Chart.TickMarksEnum.Outside Then
 						xa.MinorTickMark = Excel.XlTickMark.xlTickMarkOutside
 					End If
-					If .TickMajor <> C1.Win.C1Chart.TickMarksEnum.None Then xa.MinorUnit = .UnitMinor
+					If .TickMinor <> C1.Win.C1Chart.TickMarksEnum.None Then xa.MinorUnit = .UnitMinor
 					xa.MajorUnit = .UnitMajor
 					xa.ReversePlotOrder = .Reversed
 				End With
@@ -431,6 +435,20 @@ Public Class clsExcel
 		If mFileName <> "" Then Book.SaveAs(mFileName, Excel.XlFileFormat.xlExcel7)
 		App.Quit()
 	End Sub
+	Private Function ExcelLineStyle(ByVal p As C1.Win.C1Chart.LinePatternEnum) As Excel.XlLineStyle
+		Select Case p
+			Case C1.Win.C1Chart.LinePatternEnum.Dash
+				Return Excel.XlLineStyle.xlDash
+			Case C1.Win.C1Chart.LinePatternEnum.DashDot
+				Return Excel.XlLineStyle.xlDashDot
+			Case C1.Win.C1Chart.LinePatternEnum.DashDotDot
+				Return Excel.XlLineStyle.xlDashDotDot
+			Case C1.Win.C1Chart.LinePatternEnum.Dot
+				Return Excel.XlLineStyle.xlDot
+			Case Else
+				Return Excel.XlLineStyle.xlContinuous
+		End Select
+	End Function
 	Private Function CellRef(ByVal row As Integer, ByVal col As Integer) As String
 		' Builds letters for columns 1 to 702 (A to ZZ). For example, col 28 gives Int(27/26)=1 ->
 		' "A", then 27 Mod 26=1 -> "B", so "AB".
@@ -468,7 +486,7 @@ Public Class clsExcel
 
 			' copy data lines to grid
 			Sheet.Range(CellRef(RowStart, ColShift + 1)).Activate()
-			Sheet.Paste(Sheet.Range(RangeRef(RowStart, 1, RowStart + NumRows - 1, NumCols)))
+			Sheet.Paste(Sheet.Range(RangeRef(RowStart, ColShift + 1, RowStart + NumRows - 1, ColShift + NumCols)))
 			' Leaves two blank rows before the next section.
 			Sheet.Range(CellRef(RowStart + NumRows + 2, ColShift + 1)).Activate()
 		End With

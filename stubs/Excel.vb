@@ -34,6 +34,7 @@ Namespace Microsoft.Office.Interop.Excel
 	End Enum
 	Public Enum XlLineStyle
 		xlContinuous
+		xlDash
 		xlDashDot
 		xlDashDotDot
 		xlDot
@@ -364,8 +365,12 @@ Namespace Microsoft.Office.Interop.Excel
 
 	''' <summary>A chart's series, numbered from 1.</summary>
 	Public Class SeriesCollection
-		Implements IEnumerable
 		Friend ReadOnly List As New List(Of Series)
+		Public ReadOnly Property Count As Integer
+			Get
+				Return List.Count
+			End Get
+		End Property
 		Default Public ReadOnly Property Item(ByVal Index As Integer) As Series
 			Get
 				Return List(Index - 1)
@@ -375,10 +380,6 @@ Namespace Microsoft.Office.Interop.Excel
 			Dim s As New Series(Me)
 			List.Add(s)
 			Return s
-		End Function
-		' A copy is walked, so that the caller may delete series on the way.
-		Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-			Return List.ToArray().GetEnumerator()
 		End Function
 	End Class
 
