@@ -243,9 +243,9 @@ Friend Class clsProject
                         Input(fil, LineItem)
                         Input(fil, .BODu)
                         Input(fil, LineItem)
-                        Input(fil, .BODu2)
-                        Input(fil, LineItem)
                         Input(fil, .KRate)
+                        Input(fil, LineItem)
+                        Input(fil, .BODu2)
                         Input(fil, LineItem)
                         Input(fil, .KRate2)
                         Input(fil, LineItem)
@@ -361,8 +361,8 @@ Friend Class clsProject
                     ' "0930", which is 09:30.
                     Data4Time = Data4Time.PadLeft(4, "0"c)
 
-                    .DateTime = CDate(String.Format("{0}/{1}/{2} {3}:{4}", _
-                                       DataMonth, DataDay, DataYear, Data4Time.Substring(0, 2), Data4Time.Substring(2, 2)))
+                    .DateTime = New Date(DataYear, DataMonth, DataDay, _
+                                       CInt(Data4Time.Substring(0, 2)), CInt(Data4Time.Substring(2, 2)), 0)
                     ' The first BOD row's lab DO becomes the setup DO.
                     If row = 1 Then
                         Newstruct.SetupDO = .DoLab
@@ -407,8 +407,8 @@ Friend Class clsProject
                         Input(fil, InputStr) : .NH3 = Val(InputStr)
                         Input(fil, InputStr) : .NO3 = Val(InputStr)
                         Input(fil, .Elapsed)
-                        .DateTime = CDate(String.Format("{0}/{1}/{2} {3}:{4}", _
-                                       DataMonth, DataDay, DataYear, datatime.Substring(0, 2), datatime.Substring(2, 2)))
+                        .DateTime = New Date(DataYear, DataMonth, DataDay, _
+                                       CInt(datatime.Substring(0, 2)), CInt(datatime.Substring(2, 2)), 0)
 
                         If CInt(fileType * 100) >= 301 Then
                             Input(fil, .Initials)
@@ -424,8 +424,8 @@ Friend Class clsProject
             ' ProjectData is replaced only here, after every section has been read.
             ProjectData = Newstruct.Copy()
 
-            Newstruct.FileName = FileName
-            Newstruct.Modified = False
+            ProjectData.FileName = FileName
+            ProjectData.Modified = False
 
         Catch ex As Exception
             ' The file number is closed here only on failure.
@@ -1210,6 +1210,7 @@ Friend Class clsProject
                             'BOD Report, only shown when the tbod is run
                             ReportHeading = "Calculated Total BOD Results"
                             ThisComponentNum = enumDataSeries.TotalBOD
+                            ReportLen = .Component(ThisComponentNum).NumPoints
                             DataVar(0) = True
                             DataVar(19) = True : DataVar(20) = True
                             ' Fitted and difference columns appear only when the component has a
@@ -1221,6 +1222,7 @@ Friend Class clsProject
                             'Nitrogen Report
                             ReportHeading = "Calculated Nitrogenous BOD Results"
                             ThisComponentNum = enumDataSeries.Nitrogen
+                            ReportLen = .Component(ThisComponentNum).NumPoints
                             DataVar(0) = True
                             DataVar(19) = True : DataVar(20) = True
                             DataVar(21) = (.Component(enumDataSeries.Nitrogen).Fitmethod <> enumFitMethod.None)
@@ -1230,7 +1232,13 @@ Friend Class clsProject
 
                             'Report to show the current-working best fit
                             'Shows the fitted parameters and the goodness of fit.
-                            If .NumComponents = 0 Then GoTo NextReport
+                            If .NumComponents = 0 Then
+                                If Not Prnt Is Nothing Then
+                                    Prnt.Close()
+                                    Prnt.Dispose()
+                                End If
+                                GoTo NextReport
+                            End If
 
                             ' With no components, the GoTo above leaves the Sub at its end label,
                             ' so later reports in arReportNum and the print step are not reached.
@@ -1361,9 +1369,9 @@ Friend Class clsProject
                                                 CurveFit &= "~First Order"
                                                 ReportString &= "FO~Fixed|Logis"
                                                 FitColNum += 1
-                                                SumBod5 += .fRatio * .BODu
+                                                SumBod5 += .BODu / .fRatio
                                                 SumBODu += .BODu
-                                                Bod5 &= String.Format("~{0:0.00}", .fRatio * .BODu)
+                                                Bod5 &= String.Format("~{0:0.00}", .BODu / .fRatio)
                                                 BODu &= String.Format("~{0:0.00}", .BODu)
                                                 KRate &= String.Format("~{0:0.000}", .KRate)
                                                 fRat &= String.Format("~{0:0.00}", .fRatio)
@@ -1385,9 +1393,9 @@ Friend Class clsProject
                                                 CurveFit &= "~First Order 1"
                                                 ReportString &= "FO~Fixed|FO"
                                                 FitColNum += 1
-                                                SumBod5 += .fRatio * .BODu
+                                                SumBod5 += .BODu / .fRatio
                                                 SumBODu += .BODu
-                                                Bod5 &= String.Format("~{0:0.00}", .fRatio * .BODu)
+                                                Bod5 &= String.Format("~{0:0.00}", .BODu / .fRatio)
                                                 BODu &= String.Format("~{0:0.00}", .BODu)
                                                 KRate &= String.Format("~{0:0.000}", .KRate)
                                                 fRat &= String.Format("~{0:0.00}", .fRatio)
@@ -1395,9 +1403,9 @@ Friend Class clsProject
                                                 RMS &= String.Format("~{0:0.000}", .RMSError)
                                                 AvgAbsDev &= String.Format("~{0:0.000}", .AvgDev)
                                                 CurveFit &= "~First Order 2"
-                                                SumBod5 += .fRatio2 * .BODu2
+                                                SumBod5 += .BODu2 / .fRatio2
                                                 SumBODu += .BODu2
-                                                Bod5 &= String.Format("~{0:0.00}", .fRatio2 * .BODu2)
+                                                Bod5 &= String.Format("~{0:0.00}", .BODu2 / .fRatio2)
                                                 BODu &= String.Format("~{0:0.00}", .BODu2)
                                                 KRate &= String.Format("~{0:0.000}", .KRate2)
                                                 fRat &= String.Format("~{0:0.00}", .fRatio2)
@@ -1408,9 +1416,9 @@ Friend Class clsProject
                                             Case enumFitMethod.LaggedFirstOrder
                                                 CurveFit = CurveFit & "~" & FitDesc(.Fitmethod)
                                                 ReportString = ReportString & "Lagged FO"
-                                                SumBod5 += .fRatio * .BODu
+                                                SumBod5 += .BODu / .fRatio
                                                 SumBODu += .BODu
-                                                Bod5 &= String.Format("~{0:0.00}", .fRatio * .BODu)
+                                                Bod5 &= String.Format("~{0:0.00}", .BODu / .fRatio)
                                                 BODu &= String.Format("~{0:0.00}", .BODu)
                                                 KRate &= String.Format("~{0:0.000}", .KRate)
                                                 fRat &= String.Format("~{0:0.00}", .fRatio)
@@ -1675,6 +1683,10 @@ Friend Class clsProject
                             If Output <> enumOutput.outputNone Then
                                 Prnt.AddGridContents(ReportHeading, fgDest, 0, False)
                                 Prnt.fgPrint.AutoSizeCol(2)
+                                If PrintFtr Then
+                                    'Insert a chart representing the goodness of fit to the best fit
+                                    Prnt.AddImage(DirectCast(SourceForm, frmReport).chtData, ReportHeading)
+                                End If
                             End If
 
                         Case enumReports.BestFitRptMulti
@@ -1821,7 +1833,7 @@ Friend Class clsProject
 
                                         Dim Difference As Single = .Predicted(ElapsedDev) - .DataPoint(j).BOD
                                         If .Fitmethod <> enumFitMethod.None Then
-                                            fgDest.SetData(j, CellCol + 3, Difference.ToString("0.00"))
+                                            fgDest.SetData(j, CellCol + CShort(IIf(ItemIn(.Fitmethod, enumFitMethod.FirstOrderPlusLogistics, enumFitMethod.DualFirstOrder), 4, 3)), Difference.ToString("0.00"))
                                         End If
 
                                     Next j
@@ -1843,15 +1855,15 @@ Friend Class clsProject
                                             Case enumFitMethod.None
                                                 LastCol = CellCol + 1
                                             Case enumFitMethod.FirstOrderPlusLogistics
-                                                fgDest.SetData(CellRow, CellCol + 2, Choose(j, "First Order Fit", (.fRatio * .BODu).ToString("0.00"), _
+                                                fgDest.SetData(CellRow, CellCol + 2, Choose(j, "First Order Fit", (.BODu / .fRatio).ToString("0.00"), _
                                                                                       .BODu.ToString("0.00"), .fRatio.ToString("0.00"), .KRate.ToString("0.000"), ""))
                                                 fgDest.SetData(CellRow, CellCol + 3, Choose(j, "Logistics Fit", Logistics(5, .BODu2, .Kn, .A).ToString("0.00"), _
                                                                                       .BODu2.ToString("0.00"), "", .Kn.ToString("0.000"), .A.ToString("0.000")))
                                                 LastCol = CellCol + 4
                                             Case enumFitMethod.DualFirstOrder
-                                                fgDest.SetData(CellRow, CellCol + 2, Choose(j, "First Order Fit", (.fRatio * .BODu).ToString("0.00"), _
+                                                fgDest.SetData(CellRow, CellCol + 2, Choose(j, "First Order Fit", (.BODu / .fRatio).ToString("0.00"), _
                                                                                       .BODu.ToString("0.00"), .fRatio.ToString("0.00"), .KRate.ToString("0.000"), ""))
-                                                fgDest.SetData(CellRow, CellCol + 3, Choose(j, "First Order Fit", (.fRatio2 * .BODu2).ToString("0.00"), _
+                                                fgDest.SetData(CellRow, CellCol + 3, Choose(j, "First Order Fit", (.BODu2 / .fRatio2).ToString("0.00"), _
                                                                                       .BODu2.ToString("0.00"), .fRatio2.ToString("0.00"), .KRate2.ToString("0.000"), ""))
                                                 LastCol = CellCol + 4
                                             ' The inner Choose calls are indexed by fit method: 1
@@ -2036,7 +2048,7 @@ Friend Class clsProject
 
                                 GoodnessOfFit(ThisComponentNum, SumSquares, RMSValue, StdDev, fRatio)
 
-                                fgDest.AddRow("~~~Sum squares:~" & SumSquares.ToString("0.00"))
+                                fgDest.AddRow("~~~Avg Abs Dev:~" & SumSquares.ToString("0.00"))
                                 fgDest.AddRow("~~~RMS:~" & RMSValue.ToString("0.00"))
                                 fgDest.AddRow("~~~Std Dev:~" & StdDev.ToString("0.00"))
                                 fgDest.AddRow("~~~f Ratio:~" & fRatio.ToString("0.00"))
@@ -2384,7 +2396,7 @@ NextReport:
                         SumTT2 = SumTT2 + x * x
                     End With
                 Next i
-                Dim LogisticsCorrX As Short = .NumPoints - 2
+                Dim LogisticsCorrX As Short = .NumPoints
                 Dim lssum As Double = LogisticsCorrX * SumTT2 - SumT2 * SumT2
                 If lssum = 0 Then lssum = 0.00001
                 intercept = (SumTT2 * SumY - SumT2 * SumTY) / lssum
@@ -2942,6 +2954,7 @@ NextReport:
             ReDim Copy.Description(Description.Length)
             Array.Copy(Description, Copy.Description, Description.Length)
 
+            ReDim Copy.ReportHeading(ReportHeading.Length - 1)
             Array.Copy(ReportHeading, Copy.ReportHeading, ReportHeading.Length)
             ReDim Copy.BodPoint(BodPoint.Length)
             Array.Copy(BodPoint, Copy.BodPoint, BodPoint.Length)

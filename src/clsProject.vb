@@ -333,6 +333,7 @@ Friend Class clsProject
             U = Me
             ReDim U.Description(UBound(Description) + 1)
             Array.Copy(Description, U.Description, Description.Length)
+            ReDim U.ReportHeading(UBound(ReportHeading))
             Array.Copy(ReportHeading, U.ReportHeading, ReportHeading.Length)
 
             ' The new array is one slot longer than the source. The extra slot keeps default
@@ -723,7 +724,7 @@ Friend Class clsProject
                     ' Times shorter than four characters are left-padded before slicing, so
                     ' "930" becomes "0930" and reads as 09:30.
                     SampleTime = SampleTime.PadLeft(4, "0"c)
-                    .DateTime = $"{Month}/{Day}/{Year} {SampleTime.Substring(0, 2)}:{SampleTime.Substring(2, 2)}"
+                    .DateTime = DateSerial(Year, Month, Day).AddHours(CInt(SampleTime.Substring(0, 2))).AddMinutes(CInt(SampleTime.Substring(2, 2)))
                     ' The first reading becomes the setup DO, the same rule CalcProcess
                     ' applies.
                     If DataNum = 1 Then tempProject.SetupDO = .DoLab
@@ -756,7 +757,7 @@ Friend Class clsProject
                         Input(fil, DataIn)
                         .NO3 = Val(DataIn)
                         Input(fil, .Elapsed)
-                        .DateTime = $"{Month}/{Day}/{Year} {SampleTime.Substring(0, 2)}:{SampleTime.Substring(2, 2)}"
+                        .DateTime = DateSerial(Year, Month, Day).AddHours(CInt(SampleTime.Substring(0, 2))).AddMinutes(CInt(SampleTime.Substring(2, 2)))
                         If CInt(VersionNum * 100) >= 301 Then
                             Input(fil, .Initials)
                             Input(fil, .Remarks)
@@ -772,8 +773,8 @@ Friend Class clsProject
             ' Copy gives ProjectData its own point and component arrays, so nothing later done
             ' to tempProject reaches it.
             ProjectData = tempProject.Copy()
-            tempProject.FileName = FileName
-            tempProject.Modified = False
+            ProjectData.FileName = FileName
+            ProjectData.Modified = False
 
         Catch e As Exception
             ' The file is closed here only on failure. On success it stays open for the caller
@@ -1548,6 +1549,7 @@ Friend Class clsProject
                             Case enumReports.BodRpt
                                 Ttle = "Calculated Total BOD Results"
                                 ThisComponentNum = enumDataSeries.TotalBOD
+                                NumPoints = .Component(ThisComponentNum).NumPoints
                                 Var(enumReportVars.DataNum) = True
 
                                 Var(enumReportVars.BestElapsed) = True
@@ -1558,6 +1560,7 @@ Friend Class clsProject
                             Case enumReports.NitRpt
                                 Ttle = "Calculated Nitrogenous BOD Results"
                                 ThisComponentNum = enumDataSeries.Nitrogen
+                                NumPoints = .Component(ThisComponentNum).NumPoints
                                 Var(enumReportVars.DataNum) = True
                                 Var(enumReportVars.BestElapsed) = True
                                 Var(enumReportVars.BestBOD) = True
@@ -1565,9 +1568,13 @@ Friend Class clsProject
                                 Var(enumReportVars.DiffBOD) = ThisComponentNum = enumDataSeries.Nitrogen AndAlso .Component(0).Fitmethod <> enumFitMethod.None
 
                             Case enumReports.BestFitRpt
-                                ' With no components the Sub ends here, so no later report in
-                                ' arReportNum is built and nothing is printed.
-                                If .NumComponents = 0 Then Exit Sub
+                                ' With no components the print form is closed and the Sub ends
+                                ' here, so no later report in arReportNum is built and nothing is
+                                ' printed.
+                                If .NumComponents = 0 Then
+                                    If rep IsNot Nothing Then rep.Close() : rep.Dispose()
+                                    Exit Sub
+                                End If
 
                                 If ThisComponentNum = enumDataSeries.Multi Then
                                     Ttle = "Current Multi-Component BOD Fit Results"
@@ -1668,7 +1675,7 @@ Friend Class clsProject
                                                     ReportVar7 &= $"~{ .A:0.000}" : ReportVar8 &= $"~{ .RMSError:0.000}" : ReportVar9 &= $"~{ .AvgDev:0.000}"
                                                 Case enumFitMethod.FirstOrderPlusLogistics
                                                     ReportVar2 &= "~First Order" : ReportVar1 &= "FO~Fixed|Logis" : NumIncl += 1
-                                                    BestFit1 += .fRatio * .BODu : MeasBOD += .BODu : ReportVar3 &= $"~{ .fRatio * .BODu:0.00}"
+                                                    BestFit1 += .BODu / .fRatio : MeasBOD += .BODu : ReportVar3 &= $"~{ .BODu / .fRatio:0.00}"
                                                     ReportVar4 &= $"~{ .BODu:0.00}" : ReportVar6 &= $"~{ .KRate:0.000}" : ReportVar5 &= $"~{ .fRatio:0.00}"
                                                     ReportVar7 &= "~" : ReportVar8 &= $"~{ .RMSError:0.000}" : ReportVar9 &= $"~{ .AvgDev:0.000}"
 
@@ -1678,17 +1685,17 @@ Friend Class clsProject
                                                     ReportVar7 &= $"~{ .A:0.000}" : ReportVar8 &= "~" : ReportVar9 &= "~"
                                                 Case enumFitMethod.DualFirstOrder
                                                     ReportVar2 &= "~First Order 1" : ReportVar1 &= "FO~Fixed|FO" : NumIncl += 1
-                                                    BestFit1 += .fRatio * .BODu : MeasBOD += .BODu : ReportVar3 &= $"~{ .fRatio * .BODu:0.00}"
+                                                    BestFit1 += .BODu / .fRatio : MeasBOD += .BODu : ReportVar3 &= $"~{ .BODu / .fRatio:0.00}"
                                                     ReportVar4 &= $"~{ .BODu:0.00}" : ReportVar6 &= $"~{ .KRate:0.000}" : ReportVar5 &= $"~{ .fRatio:0.00}"
                                                     ReportVar7 &= "~" : ReportVar8 &= $"~{ .RMSError:0.000}" : ReportVar9 &= $"~{ .AvgDev:0.000}"
 
                                                     ReportVar2 &= "~First Order 2"
-                                                    BestFit1 += .fRatio2 * .BODu2 : MeasBOD += .BODu2 : ReportVar3 &= $"~{ .fRatio2 * .BODu2:0.00}"
+                                                    BestFit1 += .BODu2 / .fRatio2 : MeasBOD += .BODu2 : ReportVar3 &= $"~{ .BODu2 / .fRatio2:0.00}"
                                                     ReportVar4 &= $"~{ .BODu2:0.00}" : ReportVar6 &= $"~{ .KRate2:0.000}" : ReportVar5 &= $"~{ .fRatio2:0.00}"
                                                     ReportVar7 &= "~" : ReportVar8 &= "~" : ReportVar9 &= "~"
                                                 Case enumFitMethod.LaggedFirstOrder
                                                     ReportVar2 &= "~" & FitDesc(.Fitmethod) : ReportVar1 &= "Lagged FO"
-                                                    BestFit1 += .fRatio * .BODu : MeasBOD += .BODu : ReportVar3 &= $"~{ .fRatio * .BODu:0.00}"
+                                                    BestFit1 += .BODu / .fRatio : MeasBOD += .BODu : ReportVar3 &= $"~{ .BODu / .fRatio:0.00}"
                                                     ReportVar4 &= $"~{ .BODu:0.00}" : ReportVar6 &= $"~{ .KRate:0.000}" : ReportVar5 &= $"~{ .fRatio:0.00}"
                                                     ReportVar7 &= $"~{ .Lag:0.000}" : ReportVar8 &= $"~{ .RMSError:0.000}" : ReportVar9 &= $"~{ .AvgDev:0.000}"
                                             End Select
@@ -1855,6 +1862,7 @@ Friend Class clsProject
                                 fgDest.AddRow(ReportVar8)
                                 fgDest.AutoSizeCol(1)
                                 If Output <> enumOutput.outputNone Then rep.AddGridContents(Ttle, fgDest, 0, False) : rep.fgPrint.AutoSizeCol(2)
+                                If Output <> enumOutput.outputNone AndAlso ReportFt Then rep.AddImage(CType(SourceForm, frmReport).chtData, Ttle)
 
                             Case enumReports.BestFitRptMulti
                                 Ttle = "Current Multi-Component BOD Fit Results"
@@ -2011,12 +2019,12 @@ Friend Class clsProject
                                                 Case enumFitMethod.None
                                                     Col3 = Col2 + 1
                                                 Case enumFitMethod.FirstOrderPlusLogistics
-                                                    fgDest.SetData(RowNum, Col2 + 2, Choose(u, "First Order Fit", (.fRatio * .BODu).ToString("0.00"), .BODu.ToString("0.00"), .fRatio.ToString("0.00"), .KRate.ToString("0.000"), ""))
+                                                    fgDest.SetData(RowNum, Col2 + 2, Choose(u, "First Order Fit", (.BODu / .fRatio).ToString("0.00"), .BODu.ToString("0.00"), .fRatio.ToString("0.00"), .KRate.ToString("0.000"), ""))
                                                     fgDest.SetData(RowNum, Col2 + 3, Choose(u, "Logistics Fit", Logistics(5, .BODu2, .Kn, .A).ToString("0.00"), .BODu2.ToString("0.00"), "", .Kn.ToString("0.000"), .A.ToString("0.000")))
                                                     Col3 = Col2 + 4
                                                 Case enumFitMethod.DualFirstOrder
-                                                    fgDest.SetData(RowNum, Col2 + 2, Choose(u, "First Order Fit", (.fRatio * .BODu).ToString("0.00"), .BODu.ToString("0.00"), .fRatio.ToString("0.00"), .KRate.ToString("0.000"), ""))
-                                                    fgDest.SetData(RowNum, Col2 + 3, Choose(u, "First Order Fit", (.fRatio2 * .BODu2).ToString("0.00"), .BODu2.ToString("0.00"), .fRatio2.ToString("0.00"), .KRate2.ToString("0.000"), ""))
+                                                    fgDest.SetData(RowNum, Col2 + 2, Choose(u, "First Order Fit", (.BODu / .fRatio).ToString("0.00"), .BODu.ToString("0.00"), .fRatio.ToString("0.00"), .KRate.ToString("0.000"), ""))
+                                                    fgDest.SetData(RowNum, Col2 + 3, Choose(u, "First Order Fit", (.BODu2 / .fRatio2).ToString("0.00"), .BODu2.ToString("0.00"), .fRatio2.ToString("0.00"), .KRate2.ToString("0.000"), ""))
                                                     Col3 = Col2 + 4
                                                 Case Else
                                                     ' For a single-curve fit the inner Choose calls
@@ -2164,7 +2172,7 @@ Friend Class clsProject
                                 With ProjectData.Component(ThisComponentNum)
                                     If .Fitmethod <> enumFitMethod.None Then
                                         GoodnessOfFit(ThisComponentNum, SSE, RMS, StdDev, fRatio)
-                                        fgDest.AddRow("~~~Sum squares:~" & SSE.ToString("0.00"))
+                                        fgDest.AddRow("~~~Avg Abs Dev:~" & SSE.ToString("0.00"))
                                         fgDest.AddRow("~~~RMS:~" & RMS.ToString("0.00"))
                                         fgDest.AddRow("~~~Std Dev:~" & StdDev.ToString("0.00"))
                                         fgDest.AddRow("~~~f Ratio:~" & fRatio.ToString("0.00"))
@@ -2489,11 +2497,11 @@ Friend Class clsProject
 
             ' The 0.00001 substitute keeps the division finite when all elapsed times
             ' coincide.
-            HoldVar = (.NumPoints - 2) * LSum_x2 - LSum_x * LSum_x
+            HoldVar = .NumPoints * LSum_x2 - LSum_x * LSum_x
             If HoldVar = 0 Then HoldVar = 0.00001
             BCalc = (LSum_x2 * LSum_y - LSum_x * LSum_xy) / HoldVar
             ' ACalc becomes the Kn seed and BCalc the A seed for logistic fits.
-            ACalc = -((.NumPoints - 2) * LSum_xy - LSum_x * LSum_y) / HoldVar
+            ACalc = -(.NumPoints * LSum_xy - LSum_x * LSum_y) / HoldVar
 
             ' structPreferences is a value type, so changes made here never alter
             ' ProjectData.Preferences. Methods not listed, and estimates that fail their

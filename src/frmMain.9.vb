@@ -52,7 +52,9 @@ Partial Public Class frmMain
                     sCol = 1
                     If ThisProject.ProjectData.DataTypeBOD = clsProject.enumDataType.StandardLab Then
                         strCell = fgBOD.GetCell(sRow, sCol, Nothing, False) ' Column 1 = DateTime
-                        If IsDate(strCell) Then
+                        If Date.TryParseExact(strCell, "MM/dd/yy HH:mm", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, .DateTime) Then
+                            ' The grid shows dates month first, whatever the locale.
+                        ElseIf IsDate(strCell) Then
                             .DateTime = strCell
                         Else
                             ' Text that is not a date is stored as this fixed placeholder, so
@@ -106,7 +108,9 @@ Partial Public Class frmMain
                     sCol = 1
                     strCell = fgNit.GetCell(sRow, sCol, Nothing, False)
                     If ThisProject.ProjectData.DataTypeNit = clsProject.enumDataType.StandardLab Then
-                        If IsDate(strCell) Then
+                        If Date.TryParseExact(strCell, "MM/dd/yy HH:mm", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, .DateTime) Then
+                            ' The grid shows dates month first, whatever the locale.
+                        ElseIf IsDate(strCell) Then
                             .DateTime = strCell
                         Else
                             .DateTime = "01/01/2000 00:00"
