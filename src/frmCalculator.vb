@@ -346,10 +346,10 @@ Public Class frmCalculator
                     dsBODt.Value = ds1Bod.Value * dsPctExert.Value / 100.0F
                     ds2Bod.Value = CType(-Math.Log((1.0F - dsBODt.Value / ds1Bod.Value)) / dsDays.Value, Single)
                 Case clsProject.enumFitMethod.LaggedFirstOrder
-                    dsBODt.Value = (ds1Bod.Value + ds3Bod.Value) * dsPctExert.Value / 100.0F
+                    dsBODt.Value = ds1Bod.Value * dsPctExert.Value / 100.0F
                     ds2Bod.Value = CType(-Math.Log((1.0F - dsBODt.Value / ds1Bod.Value)) / (dsDays.Value - ds3Bod.Value), Single)
                 Case clsProject.enumFitMethod.Logistics
-                    dsBODt.Value = (ds1Bod.Value + ds3Bod.Value) * dsPctExert.Value / 100.0F
+                    dsBODt.Value = ds1Bod.Value * dsPctExert.Value / 100.0F
                     ds2Bod.Value = CType((ds3Bod.Value - Math.Log(ds1Bod.Value / dsBODt.Value - 1.0F)) / dsDays.Value, Single)
                 Case Else
                     dsBODt.Value = (ds1Bod.Value + ds3Bod.Value) * dsPctExert.Value / 100.0F
@@ -362,10 +362,10 @@ Public Class frmCalculator
                     dsBODt.Value = (ds1Bod.Value) * (1.0F - dsPctRemain.Value / 100.0F)
                     ds2Bod.Value = CType(-Math.Log((1.0F - dsBODt.Value / ds1Bod.Value)) / dsDays.Value, Single)
                 Case clsProject.enumFitMethod.LaggedFirstOrder
-                    dsBODt.Value = (ds1Bod.Value + ds3Bod.Value) * (1.0F - dsPctRemain.Value / 100.0F)
+                    dsBODt.Value = ds1Bod.Value * (1.0F - dsPctRemain.Value / 100.0F)
                     ds2Bod.Value = CType(-Math.Log((1.0F - dsBODt.Value / ds1Bod.Value)) / (dsDays.Value - ds3Bod.Value), Single)
                 Case clsProject.enumFitMethod.Logistics
-                    dsBODt.Value = (ds1Bod.Value + ds3Bod.Value) * (1.0F - dsPctRemain.Value / 100.0F)
+                    dsBODt.Value = ds1Bod.Value * (1.0F - dsPctRemain.Value / 100.0F)
                     ds2Bod.Value = CType((ds3Bod.Value - Math.Log(ds1Bod.Value / dsBODt.Value - 1.0F)) / dsDays.Value, Single)
                 Case Else
                     dsBODt.Value = (ds1Bod.Value + ds3Bod.Value) * (1.0F - dsPctRemain.Value / 100.0F)
