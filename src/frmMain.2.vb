@@ -143,7 +143,7 @@ Partial Public Class frmMain
 
         ' Swallows Enter in single-line text boxes. The project comments box keeps Enter for new
         ' lines.
-        If e.KeyChar = vbCr And ActiveControl.GetType Is GetType(TextBox) And ActiveControl.Name <> txtProjComments.Name Then e.Handled = True
+        If e.KeyChar = vbCr AndAlso ActiveControl IsNot Nothing AndAlso ActiveControl.GetType Is GetType(TextBox) AndAlso ActiveControl.Name <> txtProjComments.Name Then e.Handled = True
 
     End Sub
 
@@ -434,10 +434,12 @@ Partial Public Class frmMain
         Dim headerText As String = thisTab.Text
 
         ' Draw the text.
-        Dim stringF As New StringFormat()
-        stringF.Alignment = StringAlignment.Center
-        Dim f As New Font("Segoe UI", 10, FontStyle.Regular)
-        e.Graphics.DrawString(headerText, f, Brushes.Blue, tabTextArea, stringF)
+        Using stringF As New StringFormat()
+            stringF.Alignment = StringAlignment.Center
+            Using f As New Font("Segoe UI", 10, FontStyle.Regular)
+                e.Graphics.DrawString(headerText, f, Brushes.Blue, tabTextArea, stringF)
+            End Using
+        End Using
     End Sub
 
     Private Sub tabMain_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tabMain.SelectedIndexChanged
@@ -543,7 +545,7 @@ Partial Public Class frmMain
 
         Try
             ' Commits an edit still open in a grid cell, so it is counted as a modification.
-            If TypeOf ActiveControl.Parent Is MyFlexGrid Then DirectCast(ActiveControl.Parent, MyFlexGrid).FinishEditing()
+            If ActiveControl IsNot Nothing AndAlso TypeOf ActiveControl.Parent Is MyFlexGrid Then DirectCast(ActiveControl.Parent, MyFlexGrid).FinishEditing()
             Dim ProjectModified As Boolean = False
             For ix As Integer = 0 To NumProjects - 1
                 With Project(ix)
