@@ -77,6 +77,7 @@ Partial Public Class frmMain
                             If SaveFileDialog.FilterIndex = 2 Then
                                 If Dlg.lstVersions.SelectedItems.Count > 1 Then
                                     MessageBox.Show("You must select only one test to save to a LtBod 2.2 format file.", "Save Test(s) to BOD File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                    Exit Sub
                                 End If
                                 WriteVersion(fn, Dlg.lstVersions.SelectedIndex, ProgressBar, True, 0) '-----v1.05----
                             Else
@@ -184,7 +185,7 @@ Partial Public Class frmMain
         Try
             With New OpenFileDialog()
                 .DefaultExt = "bod"
-                .Filter = "LtBod Files (*.bod)|*.bod|Original Time Series Files (*.fit)|*.fit|Modified Time Series Files (*.wrk)|*.wrk|All LtBod Files (*.bod,*.fit,*.wrk)|*.bod;*.fit;|*.wrk|"
+                .Filter = "LtBod Files (*.bod)|*.bod|Original Time Series Files (*.fit)|*.fit|Modified Time Series Files (*.wrk)|*.wrk|All LtBod Files (*.bod,*.fit,*.wrk)|*.bod;*.fit;*.wrk"
                 .CheckFileExists = True
                 .AddExtension = True
                 .Multiselect = False
@@ -366,6 +367,7 @@ Partial Public Class frmMain
             Dlg.Dispose()
             Dlg = Nothing
         Catch Ex As Exception
+            tabMain.Visible = True ' Make options visible.
             ErrorMsg("", Ex)
         End Try
     End Sub
