@@ -141,7 +141,7 @@ Partial Public Class frmMain
 
         'Catch enter key so that pressing enter in text fields in the ProjComments tab
         'does not close the tab and move to the next.
-        If e.KeyChar = vbCr And (ActiveControl.GetType Is GetType(TextBox)) And _
+        If e.KeyChar = vbCr AndAlso Not ActiveControl Is Nothing AndAlso (ActiveControl.GetType Is GetType(TextBox)) AndAlso _
             ActiveControl.Name <> txtProjComments.Name Then
             e.Handled = True
         End If
@@ -152,8 +152,8 @@ Partial Public Class frmMain
                               ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
 
         'If enter was pressed and not in a text window, move to next control instead of beeping
-        If Not ActiveControl Is Nothing AndAlso e.KeyCode = Keys.Enter And Not (ActiveControl.GetType Is GetType(MyFlexGrid)) And _
-            Not (ActiveControl.Parent.GetType Is GetType(MyFlexGrid)) And ActiveControl.Name <> txtProjComments.Name Then
+        If Not ActiveControl Is Nothing AndAlso e.KeyCode = Keys.Enter AndAlso Not (ActiveControl.GetType Is GetType(MyFlexGrid)) AndAlso _
+            Not (ActiveControl.Parent.GetType Is GetType(MyFlexGrid)) AndAlso ActiveControl.Name <> txtProjComments.Name Then
             ' Shift+Enter moves to the previous control.
             Me.SelectNextControl(ActiveControl, Not e.Shift, True, True, True)
         End If
@@ -195,7 +195,7 @@ Partial Public Class frmMain
         'Set up MRU
         mru = New clsMruStripMenu(msFileMru, _
                     New clsMruStripMenu.ClickedHandler(AddressOf mnuFileMRU1_Click), _
-                    "Software\VB and VBA Program Settings\GaEst", _
+                    "Software\VB and VBA Program Settings\LTBOD", _
                     9)
         mru.LoadFromRegistry()
 
@@ -490,6 +490,8 @@ Partial Public Class frmMain
         Dim headerFont As New Font("Microsoft Sans Serif", 10, FontStyle.Regular)
 
         e.Graphics.DrawString(headerText, headerFont, Brushes.Blue, layoutRectangle, format)
+        headerFont.Dispose()
+        format.Dispose()
 
     End Sub
 
