@@ -72,11 +72,13 @@ Partial Public Class frmMain
                         If Dlg.ShowDialog(Me) = DialogResult.OK Then
                             If Dlg.lstVersions.SelectedItems.Count = 0 Then
                                 MessageBox.Show("You must select at least one test to save.", "Save Test(s) to BOD File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                Dlg.Dispose()
                                 Exit Sub
                             End If
                             If SaveFileDialog.FilterIndex = 2 Then
                                 If Dlg.lstVersions.SelectedItems.Count > 1 Then
                                     MessageBox.Show("You must select only one test to save to a LtBod 2.2 format file.", "Save Test(s) to BOD File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                    Dlg.Dispose()
                                     Exit Sub
                                 End If
                                 WriteVersion(fn, Dlg.lstVersions.SelectedIndex, ProgressBar, True, 0) '-----v1.05----
@@ -108,6 +110,7 @@ Partial Public Class frmMain
                     ' ask if it is ok to remove it.
                     If Dlg.lstVersions.SelectedItems.Count = NumProjects Then
                         MessageBox.Show("You cannot remove all tests in a project.", "Remove Tests", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Dlg.Dispose()
                         Exit Sub
                     End If
                     ' Runs from the last selection backwards. Each removal shifts only the entries

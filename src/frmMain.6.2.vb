@@ -526,6 +526,7 @@ msVersionNew.Click, msVersionRemove.Click, msVersionOrder.Click, msVersionImport
                         If ret = Windows.Forms.DialogResult.OK Then
                             If .lstVersions.SelectedItems.Count = 0 Then
                                 MessageBox.Show("You must select at least one test to save.", "Save Test(s) to BOD File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                .Dispose()
                                 Exit Sub
                             Else
                                 ' FilterIndex is 1-based, so 2 is the second filter entry, the DOS
@@ -534,7 +535,7 @@ msVersionNew.Click, msVersionRemove.Click, msVersionOrder.Click, msVersionImport
                                     If .lstVersions.SelectedItems.Count > 1 Then MessageBox.Show("You must select only one test to save to a LtBod 2.2 format file.", "Save Test(s) to BOD File", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     ' The older format holds one test, so only the test at
                                     ' SelectedIndex, the first selected, is written.
-                                    WriteVersion(fn, .lstVersions.SelectedIndex, ProgressBar, True)
+                                    If .lstVersions.SelectedItems.Count = 1 Then WriteVersion(fn, .lstVersions.SelectedIndex, ProgressBar, True)
                                 Else
                                     ' Write on first iteration, increment on subsequent iterations
                                     WriteVersion(fn, .lstVersions.SelectedItems.Count, ProgressBar, False)
@@ -570,6 +571,7 @@ msVersionNew.Click, msVersionRemove.Click, msVersionOrder.Click, msVersionImport
                     If .lstVersions.SelectedItems.Count = NumProjects Then
                         MessageBox.Show("You cannot remove all tests in a project.", _
                           "Remove Tests", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        .Dispose()
                         Exit Sub
                     End If
 
