@@ -364,6 +364,7 @@ Partial Public Class frmMain
 
         Catch ex As Exception
             ' Any failure while loading is reported here and the remaining steps are skipped.
+            ResumeLayout(True)
             ErrorMsg("", ex)
         End Try
     End Sub
