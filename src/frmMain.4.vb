@@ -323,7 +323,7 @@ Partial Public Class frmMain
 
             If (tabMain.SelectedIndex = 4) Or (Dlg.optAllTabs.Checked And Dlg.chkAllGraphs.Checked) Then
                 '-----v1.05----
-                If Me.lstTests.SelectedIndices.Count = 0 Then
+                If Me.lstTests.CheckedIndices.Count = 0 Then
                     lstTests.ClearSelected()
                     lstTests.SetItemChecked(cboVersion.SelectedIndex, True)
                 End If

@@ -94,8 +94,8 @@ Partial Public Class frmMain
         If tabMain.SelectedIndex = 4 Or (frmP.optAllTabs.Checked And frmP.chkAllGraphs.Checked) Then
 
             With lstTests
-                ' When no test is selected, the current project is checked so the graph has data.
-                If .SelectedIndices.Count = 0 Then
+                ' When no test is checked, the current project is checked so the graph has data.
+                If .CheckedIndices.Count = 0 Then
                     .ClearSelected()
                     .SetItemChecked(cboVersion.SelectedIndex, True)
                 End If
@@ -106,7 +106,7 @@ Partial Public Class frmMain
             ' print block is skipped.
             If frmP.optThisGrid.Checked Then
 
-                Printer.Close()
+                Printer.Dispose()
                 Printer = Nothing
 
                 Select Case outputTo
@@ -477,9 +477,9 @@ Partial Public Class frmMain
                                             .Compass = LabelCompassEnum.East
                                             .AttachMethod = AttachMethodEnum.DataIndex
                                             With .AttachMethodData
-                                                .GroupIndex = 0
+                                                .GroupIndex = IIf(Left Or Not chkAxes.Checked, 0, 1)
                                                 .SeriesIndex = chtData.ChartGroups(.GroupIndex).ChartData.SeriesList.Count - 1
-                                                .PointIndex = j - 1
+                                                .PointIndex = cnt - 1
                                             End With
                                             .Visible = True
                                             .Connected = False
