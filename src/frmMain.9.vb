@@ -214,7 +214,10 @@ Partial Public Class frmMain
         ilLargeIcons.Images.Add(bIcon)
         ExtractIcon.DisposeIcon(obj)
         obj = ExtractIcon.GetIcon(strFile, True)
-        If obj Is Nothing Then Exit Sub
+        If obj Is Nothing Then
+            ilLargeIcons.Images.RemoveAt(ilLargeIcons.Images.Count - 1)
+            Exit Sub
+        End If
         bIcon = Bitmap.FromHicon(obj.Handle)
         ilSmallIcons.Images.Add(bIcon)
         ExtractIcon.DisposeIcon(obj)
@@ -244,8 +247,8 @@ Partial Public Class frmMain
             .Filter = "All files (*.*)|*.*"
             .CheckFileExists = True
             .Multiselect = True
-            .ShowDialog(Me)
-            ' A cancelled dialog leaves FileNames empty, so nothing is added and the project is
+            If .ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            ' A cancelled dialog returns here, so nothing is added and the project is
             ' not marked modified.
             If .FileNames.Length = 0 Then Exit Sub
             Dim s As Short
