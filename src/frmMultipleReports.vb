@@ -53,4 +53,12 @@ Public Class frmMultipleReports
             btnMultiple.Enabled = .CheckedItems.Count > 0
         End With
     End Sub
+
+    Private Sub lstReports_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles lstReports.ItemCheck
+        ' ItemCheck fires before the state changes, so the pending change is counted here.
+        Dim count As Integer = lstReports.CheckedItems.Count
+        If e.CurrentValue = System.Windows.Forms.CheckState.Unchecked AndAlso e.NewValue <> System.Windows.Forms.CheckState.Unchecked Then count += 1
+        If e.CurrentValue <> System.Windows.Forms.CheckState.Unchecked AndAlso e.NewValue = System.Windows.Forms.CheckState.Unchecked Then count -= 1
+        btnMultiple.Enabled = count > 0
+    End Sub
 End Class
