@@ -50,6 +50,14 @@ Public Class frmPreferences
         ' Reading starts at row 1, past the header row.
         Dim rownum As Short = 1
         Dim colnum As Short
+        Dim maxIterations As Short
+        Try
+            maxIterations = CShort(Val(txtMaxIterations.Text))
+        Catch ex As OverflowException
+            MsgBox("The maximum iterations value is too large.", MsgBoxStyle.Exclamation)
+            txtMaxIterations.Focus()
+            Exit Sub
+        End Try
         With ThisProject.ProjectData.Preferences
             With .BODu
                 colnum = 1
@@ -82,11 +90,11 @@ Public Class frmPreferences
                 .Maximum = CSng(fgCurveFit.GetCell(rownum, colnum, Nothing, True))
             End With
             ' True means Thomas' method computes the seeds, and false forces the table values. For
-            ' the iteration limit, blank or non-numeric text gives 0, and a value above 32767
-            ' makes CShort throw.
+            ' the iteration limit, blank or non-numeric text gives 0, and a value outside the
+            ' Short range is refused before anything is stored.
             .EstimateSeeds = optThomas.Checked
             'Maximum Iterations Allowed in Non-linear Curve Fit
-            .MaxIterations = CShort(Val(txtMaxIterations.Text))
+            .MaxIterations = maxIterations
         End With
         ' This replaces the Cancel result the button carries, so the caller sees OK only after the
         ' values are stored.
