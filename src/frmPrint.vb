@@ -180,7 +180,9 @@ Public Class frmPrint
                     If IsNumeric(.Item(row, col)) Then
                         IsNum = True
                     End If
-                    maxLength = Max(maxLength, .CreateGraphics.MeasureString(.Item(row, col), .Font).Width)
+                    Using g As Graphics = .CreateGraphics
+                        maxLength = Max(maxLength, g.MeasureString(.Item(row, col), .Font).Width)
+                    End Using
                 Next row
                 If IsNum Then
                     'numbers go to the right
@@ -207,7 +209,10 @@ Public Class frmPrint
                 'loop through text columns
                 For row = destRow To .Rows.Count - 1
 
-                    Dim textWidth As Single = .CreateGraphics.MeasureString(.Item(row, col), .Font).Width
+                    Dim textWidth As Single
+                    Using g As Graphics = .CreateGraphics
+                        textWidth = g.MeasureString(.Item(row, col), .Font).Width
+                    End Using
                     If textWidth > maxWidth Then maxWidth = textWidth
 
                 Next row
@@ -273,7 +278,7 @@ Public Class frmPrint
                 strValue = strValue.Split("~")(1)
                 Dim img As Image = CType(colImages(strValue), Image)
                 .Graphics.DrawImage(img, New Rectangle(.Bounds.Left, .Bounds.Bottom - img.Height, _
-                                 img.Width, .Bounds.Height))
+                                 img.Width, img.Height))
                 ' strValue now holds only the key, so this draws the heading text at the top of
                 ' the row.
                 .Graphics.DrawString(strValue.Split("~")(0), Me.fgPrint.Styles("Hdg").Font, Brushes.Black _
@@ -323,6 +328,7 @@ Public Class frmPrint
                             ' Reopens the preview for as long as it returns Retry.
                             Do
                             Loop While previewDlg.ShowDialog = Windows.Forms.DialogResult.Retry
+                            previewDlg.Dispose()
                         Else
                             fgPrint.PrintGrid("LtBod Report", C1.Win.FlexGrid.PrintGridFlags.FitToPageWidth, .Header, .Footer)
                         End If
