@@ -207,9 +207,10 @@ Partial Public Class frmReport
                 frmPrint = Nothing
             End If
 
-            Call dlgPrint.Dispose()
-            dlgPrint = Nothing
         End If
+
+        Call dlgPrint.Dispose()
+        dlgPrint = Nothing
     End Sub
 
     Private Sub Reposition(ByVal sender As Object, ByVal sbdevent As StatusBarDrawItemEventArgs) Handles StatusBar1.DrawItem

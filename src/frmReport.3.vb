@@ -160,7 +160,7 @@ Partial Public Class frmReport
                 .IsGrid = False
                 .TabName = TabMain.SelectedTab.Text
                 ' Cancelling the options dialog leaves without creating any output.
-                If .ShowDialog(Me) = DialogResult.Cancel Then Exit Sub
+                If .ShowDialog(Me) = DialogResult.Cancel Then .Dispose() : Exit Sub
             End With
 
             Dim frmPrint As New frmPrint
