@@ -1264,7 +1264,7 @@ Partial Class frmReport
         Me.btnShift.Size = New System.Drawing.Size(112, 22)
         Me.btnShift.TabIndex = 1
         Me.btnShift.Text = "Save && Shift A&xis..."
-        Me.ToolTip.SetToolTip(Me.btnShift, "Save component and compute residuals\nusing step-wise decomposition")
+        Me.ToolTip.SetToolTip(Me.btnShift, "Save component and compute residuals"&Global.Microsoft.VisualBasic.ChrW(13)&Global.Microsoft.VisualBasic.ChrW(10)&"using step-wise decomposition")
         '
         'lblComponent
         '
@@ -1311,7 +1311,7 @@ Partial Class frmReport
         Me.btnNew.Size = New System.Drawing.Size(112, 22)
         Me.btnNew.TabIndex = 0
         Me.btnNew.Text = "&Save && Subtract..."
-        Me.ToolTip.SetToolTip(Me.btnNew, "Save component and compute residuals\nusing superposition")
+        Me.ToolTip.SetToolTip(Me.btnNew, "Save component and compute residuals"&Global.Microsoft.VisualBasic.ChrW(13)&Global.Microsoft.VisualBasic.ChrW(10)&"using superposition")
         '
         'tpKineticModels
         '
@@ -1843,7 +1843,7 @@ Partial Class frmReport
         '
         Me.msReportsMultiple.Image = My.Resources.Resources.WindowsHS
         Me.msReportsMultiple.Name = "msReportsMultiple"
-        Me.msReportsMultiple.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.R),System.Windows.Forms.Keys)
+        Me.msReportsMultiple.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.M),System.Windows.Forms.Keys)
         Me.msReportsMultiple.Size = New System.Drawing.Size(213, 22)
         Me.msReportsMultiple.Text = "&Multiple Reports..."
         Me.msReportsMultiple.ToolTipText = "Output one or more formal reports to printer, text file, or Excel"
