@@ -95,7 +95,7 @@ Partial Public Class frmReport
             With ThisProject.ProjectData
                 ' AndAlso stops before Component(SelectedIndex) is read when there are no
                 ' components or the TBOD box is unchecked.
-                If .NumComponents > 0 AndAlso chkShowTBOD.Checked AndAlso .Component(cboComponent.SelectedIndex).Fitmethod <> enumFitMethod.None Then
+                If .NumComponents > 0 AndAlso chkShowTBOD.Checked AndAlso cboComponent.SelectedIndex <> -1 AndAlso .Component(cboComponent.SelectedIndex).Fitmethod <> enumFitMethod.None Then
                     'components do not have their own cumulative curve (unless only 1) - so plot composite curve.
                     DrawCurve(enumDataSeries.Cumulative, "Cumulative Curve Fit", Color.DarkGray, False)
                 End If
@@ -131,7 +131,7 @@ Partial Public Class frmReport
             If cboComponent.SelectedIndex <> -1 Then
                 chtMulti.Footer.Text = GetFootnote(CType(cboComponent.SelectedIndex, enumDataSeries)) & GraphOptions(GraphOptionType).Footnote
             End If
-            If ThisProject.ProjectData.NumComponents > 0 Then lblFitMulti.Text = GetLabel(CType(cboComponent.SelectedIndex, enumDataSeries))
+            If ThisProject.ProjectData.NumComponents > 0 AndAlso cboComponent.SelectedIndex <> -1 Then lblFitMulti.Text = GetLabel(CType(cboComponent.SelectedIndex, enumDataSeries))
         Else
             With chtData
                 SetupChart(chtData, chkLegend.Checked)
