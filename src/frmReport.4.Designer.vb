@@ -1449,7 +1449,7 @@ Partial Class frmReport
         Me.btnShift.Size = New System.Drawing.Size(134, 27)
         Me.btnShift.TabIndex = 1
         Me.btnShift.Text = "Save && Shift A&xis..."
-        Me.ToolTip.SetToolTip(Me.btnShift, "Save component and compute residuals\nusing step-wise decomposition")
+        Me.ToolTip.SetToolTip(Me.btnShift, "Save component and compute residuals" & vbCrLf & "using step-wise decomposition")
         '
         'cboComponent
         '
@@ -1473,7 +1473,7 @@ Partial Class frmReport
         Me.btnNew.Size = New System.Drawing.Size(134, 27)
         Me.btnNew.TabIndex = 0
         Me.btnNew.Text = "&Save && Subtract..."
-        Me.ToolTip.SetToolTip(Me.btnNew, "Save component and compute residuals\nusing superposition")
+        Me.ToolTip.SetToolTip(Me.btnNew, "Save component and compute residuals" & vbCrLf & "using superposition")
         '
         'tpKineticModels
         '
@@ -2128,7 +2128,7 @@ Partial Class frmReport
         '
         Me.msReportsMultiple.Image = CType(resources.GetObject("msReportsMultiple.Image"), System.Drawing.Image)
         Me.msReportsMultiple.Name = "msReportsMultiple"
-        Me.msReportsMultiple.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.R), System.Windows.Forms.Keys)
+        Me.msReportsMultiple.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.M), System.Windows.Forms.Keys)
         Me.msReportsMultiple.Size = New System.Drawing.Size(211, 22)
         Me.msReportsMultiple.Text = "&Multiple Reports..."
         Me.msReportsMultiple.ToolTipText = "Output one or more formal reports to printer, text file, or Excel"
