@@ -121,7 +121,7 @@ Partial Public Class frmReport
                 If rtAxis Then
                     With thisSeries
                         .AxisY = New Axis With {
-                            .Position = Position.Left,
+                            .Position = Position.Right,
                             .AxisLine = True,
                             .MajorGrid = False,
                             .Title = "NBOD, mg/L"
