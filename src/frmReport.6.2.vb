@@ -43,6 +43,7 @@ Partial Public Class frmReport
                 End If
             Else
                 .ChartArea.AxisY.AutoMax = False
+                .ChartArea.AxisY.AutoMin = False
                 .ChartArea.AxisY.Min = modLtBod.GraphOptions(GraphOptionType).MinY
                 .ChartArea.AxisY.Max = modLtBod.GraphOptions(GraphOptionType).MaxY
             End If
@@ -87,7 +88,7 @@ Partial Public Class frmReport
                 Dim Index As Short
                 ' The third choice picks the component selected in the combo; the first two map
                 ' directly to the NBOD and TBOD components.
-                Index = CShort(Choose(DataSeries + 1, clsProject.enumDataSeries.Nitrogen, clsProject.enumDataSeries.TotalBOD, cboComponent.SelectedIndex))
+                Index = CShort(Choose(Math.Min(CInt(DataSeries), CInt(clsProject.enumDataSeries.Component)) + 1, clsProject.enumDataSeries.Nitrogen, clsProject.enumDataSeries.TotalBOD, cboComponent.SelectedIndex))
                 ' The log holds NumLogEntries entries at indexes 0 to NumLogEntries - 1, so the
                 ' array grows by one before the new entry is written.
                 .NumLogEntries += 1
@@ -183,6 +184,7 @@ Partial Public Class frmReport
             ' Yes fixes the TBOD fit and No fixes the NBOD fit; any other result leaves the data
             ' untouched.
             Answer = Dlg.ShowDialog(Me)
+            Dlg.Dispose()
             If Answer = DialogResult.Yes Then
                 UseTbod = True
             ElseIf Answer = DialogResult.No Then

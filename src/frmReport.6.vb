@@ -229,6 +229,7 @@ Partial Public Class frmReport
                 Case Else
                     blnDone = False
             End Select
+            fixfit.Dispose()
             If blnDone Then
                 Dim curve1 As clsProject.structBestFit
                 If blnUseBod Then
