@@ -108,8 +108,12 @@ Partial Public Class frmReport
         If strNewRec = "" Then Exit Sub
         ' Nitrogen and TotalBOD map to their own component index. The third series uses the
         ' component selected in the combo box.
-        intComponent = CType(Choose(DataSeries + 1, clsProject.enumDataSeries.Nitrogen, clsProject.enumDataSeries.TotalBOD,
-            cboComponent.SelectedIndex), Integer)
+        If DataSeries >= 3 Then
+            intComponent = cboComponent.SelectedIndex
+        Else
+            intComponent = CType(Choose(DataSeries + 1, clsProject.enumDataSeries.Nitrogen, clsProject.enumDataSeries.TotalBOD,
+                cboComponent.SelectedIndex), Integer)
+        End If
         With ThisProject.ProjectData
             ' The count is raised before the ReDim, so the array's upper bound stays NumLogEntries
             ' - 1 and Preserve keeps earlier entries.
