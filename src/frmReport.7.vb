@@ -663,8 +663,10 @@ Partial Public Class frmReport
                                                                                           chkShowNit.CheckedChanged, chkAxesMulti.CheckedChanged, chkShowBod.CheckedChanged
     ' Checkbox events can fire before ThisProject is assigned, so exit until it is.
     If ThisProject Is Nothing Then Exit Sub
-    ' In single-component mode every checkbox toggle refits TotalBOD before redrawing.
-    If Not IsMultiComponent Then CalcNLFit(enumDataSeries.TotalBOD)
+    ' In single-component mode a checkbox toggle refits TotalBOD before redrawing, but only when
+    ' a fit method is chosen and the curve has not been set by hand.
+    If Not IsMultiComponent AndAlso ThisProject.ProjectData.Component(enumDataSeries.TotalBOD).IsNLFit _
+       AndAlso ThisProject.ProjectData.Component(enumDataSeries.TotalBOD).Fitmethod <> enumFitMethod.None Then CalcNLFit(enumDataSeries.TotalBOD)
     DrawGraph()
   End Sub
 
