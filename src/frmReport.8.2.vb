@@ -281,7 +281,7 @@ Partial Public Class frmReport
         If FileName = "" Then FileName = "LtBod1.bod"
 
         'Fill it with the data points
-        HistData = ThisProject.ProjectData.Component(enumDataSeries.TotalBOD)
+        HistData = ThisProject.ProjectData.Component(enumDataSeries.Residuals)
         With Project(NumProjects - 1).ProjectData
             ' Marks the new test as unsaved in the editor.
             .Modified = True
@@ -290,7 +290,7 @@ Partial Public Class frmReport
             .Description(2) = "Source Analysis = " & HistData.Name
             .Description(3) = ""
             .DataTypeBOD = enumDataType.LabTS1
-            ' The point count comes from the source test while the values come from its TBOD
+            ' The point count comes from the source test while the values come from its residuals
             ' component, so that component must hold at least this many points.
             .NumBodPoints = ThisProject.ProjectData.NumBodPoints
             ' BodPoint is indexed from 1, so index 0 stays unused and NumBodPoints slots hold
@@ -438,9 +438,9 @@ Partial Public Class frmReport
         If frm.ShowDialog(Me) <> Windows.Forms.DialogResult.Cancel Then
             ThisProject.ProjectData.Preferences = modLtBod.ThisProject.ProjectData.Preferences
             LoadForm()
-            frm.Dispose()
-            frm = Nothing
         End If
+        frm.Dispose()
+        frm = Nothing
     End Sub
 
 

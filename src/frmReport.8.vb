@@ -324,8 +324,8 @@ Partial Public Class frmReport
             Case Else
                 ThisProject.ProjectData.Preferences = modLtBod.ThisProject.ProjectData.Preferences
                 LoadForm()
-                dlg.Dispose() : dlg = Nothing
         End Select
+        dlg.Dispose() : dlg = Nothing
     End Sub
     Private Sub optTBOD_CheckedChanged(sender As Object, e As EventArgs) Handles optTBOD.CheckedChanged, optNBOD.CheckedChanged
         ' Either choice enables both buttons. btnDataset reads optTBOD to pick its source series.
