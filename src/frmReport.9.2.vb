@@ -198,7 +198,7 @@ Partial Public Class frmReport
                 O.BOD += CurOrigin.AxisOrigin.BOD
                 .HasShiftedAxis = True
                 .AxisOrigin = O
-                ReDim .DataPoint(ThisProject.ProjectData.NumBodPoints)
+                ReDim .DataPoint(ThisProject.ProjectData.NumBodPoints + 1)
                 ' Point 1 of the new residuals is the new origin itself at (0, 0).
                 .NumPoints = 1
                 .DataPoint(.NumPoints).Elapsed = 0
