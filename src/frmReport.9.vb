@@ -43,13 +43,13 @@ Partial Public Class frmReport
             If ssDash.Length = 1 Then
                 ' Val returns 0 for text that is not a number, so both "0" and non-numeric entries
                 ' are rejected here.
-                If Val(ssDash(0)) = 0 Then
+                If Val(ssDash(0)) = 0 Or Val(ssDash(0)) > fgMulti.Rows.Count - 1 Then
                     ErrorMsg(FAIL, Nothing) : Exit Sub
                 Else
                     fgMulti.SetData(CInt(ssDash(0)), 0, "*")
                 End If
             ElseIf ssDash.Length = 2 Then
-                If Val(ssDash(0)) = 0 Or Val(ssDash(1)) = 0 Then
+                If Val(ssDash(0)) = 0 Or Val(ssDash(1)) = 0 Or Val(ssDash(1)) > fgMulti.Rows.Count - 1 Then
                     ErrorMsg(FAIL, Nothing) : Exit Sub
                 Else
                     For i As Integer = CInt(ssDash(0)) To CInt(ssDash(1))
@@ -157,7 +157,7 @@ Partial Public Class frmReport
 
                     ' Sized for the leading (0,0) point plus every raw point. DataPoint is used
                     ' from index 1.
-                    ReDim .DataPoint(ThisProject.ProjectData.NumBodPoints)
+                    ReDim .DataPoint(ThisProject.ProjectData.NumBodPoints + 1)
                     ' The new origin itself becomes point 1 at (0,0).
                     .NumPoints = 1 : .DataPoint(.NumPoints).Elapsed = 0 : .DataPoint(.NumPoints).BOD = 0
 
