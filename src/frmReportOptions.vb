@@ -1,5 +1,7 @@
 Public Class frmReportOptions
 
+    Private mHeaderEdited As Boolean
+
     Private Sub frmReportOptions_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' done at runtime so that the text displays properly in Designer.
@@ -40,6 +42,7 @@ Public Class frmReportOptions
                 Dim tb As TextBox = Choose(i + 1, txtHeader1, txtHeader2, txtHeader3, txtHeader4)
                 ThisProject.ProjectData.ReportHeading(i) = tb.Text
             Next
+            If mHeaderEdited Then ThisProject.ProjectData.Modified = True
         End If
 
         SaveSetting("LTBOD", "Reports", "Print Header", chkPrintHeader.Checked)
@@ -48,7 +51,7 @@ Public Class frmReportOptions
 
 
     Private Sub txtHeader1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtHeader1.KeyPress, txtHeader2.KeyPress, txtHeader3.KeyPress, txtHeader4.KeyPress
-        ThisProject.ProjectData.Modified = True
+        mHeaderEdited = True
     End Sub
 
     Private Sub chkLinkHeader_CheckedChanged(sender As Object, e As EventArgs) Handles chkLinkHeader.CheckedChanged
