@@ -282,8 +282,10 @@ Module modCommon
             Optional ByVal Brush As Brush = Nothing)
 
         'Set default Font and Brush
-        If Font Is Nothing Then Font = New Font("Arial", 10)
-        If Brush Is Nothing Then Brush = New SolidBrush(Color.Black)
+        Dim OwnFont As Boolean = Font Is Nothing
+        Dim OwnBrush As Boolean = Brush Is Nothing
+        If OwnFont Then Font = New Font("Arial", 10)
+        If OwnBrush Then Brush = New SolidBrush(Color.Black)
 
         'Save Graphics state
         Dim state As GraphicsState = g.Save
@@ -305,6 +307,9 @@ Module modCommon
 
         'Return Graphics state
         g.Restore(state)
+        sf.Dispose()
+        If OwnFont Then Font.Dispose()
+        If OwnBrush Then Brush.Dispose()
 
     End Sub
 
@@ -740,9 +745,9 @@ Module modCommon
 
     Friend Sub FixFilename(ByRef FileName As String)
 
-        'Keep only the part before the first dot and the last extension
-        Dim s As String() = FileName.Split(".")
-        FileName = s(0) & "." & s(s.Length - 1)
+        'Keep the chosen folder, and of the file name only the part before its first dot and the last extension
+        Dim s As String() = IO.Path.GetFileName(FileName).Split(".")
+        FileName = IO.Path.Combine(IO.Path.GetDirectoryName(FileName), s(0) & "." & s(s.Length - 1))
 
     End Sub
 
@@ -865,6 +870,7 @@ Module modCommon
                 ' KeyPreview lets the form see Escape before the focused control does, which
                 ' KeyUp_Handler needs in order to set Cancelled.
                 .KeyPreview = True
+                RemoveHandler .KeyUp, AddressOf modCommon.KeyUp_Handler
                 AddHandler .KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf modCommon.KeyUp_Handler)
                 .Cursor = Cursors.WaitCursor
                 ' Reading or writing a project sets the bar's Maximum to its point count.
