@@ -295,15 +295,15 @@ Module modLtBod
                 If AddVersions Then
                     ReDim Preserve Project(NumProjects - 1 + CShort(Val(nstr)))
                     For x As Short = NumProjects To CShort(NumProjects + CShort(Val(nstr)) - 1S)
-                        If StatusBarPanel IsNot Nothing Then StatusBarPanel.Text = String.Format("Loading test {0} or {1} from {2}...", x + 1, NumProjects + CShort(Val(nstr)), ThisFileName)
+                        If StatusBarPanel IsNot Nothing Then StatusBarPanel.Text = String.Format("Loading test {0} or {1} from {2}...", x + 1, UBound(Project) + 1, ThisFileName)
                         Project(x) = New clsProject
                         If Not Project(x).ReadModelData(FF, ProgressBar) Then
                             FileClose(FF)
                             Return False
                         End If
+                        NumProjects += 1S
                         CheckDuplicateName()
                     Next
-                    NumProjects += CShort(Val(nstr))
                 Else
                     NumProjects = CShort(Val(nstr))
                     ReDim Project(0 To NumProjects - 1)
@@ -403,7 +403,6 @@ Module modLtBod
         Dim ExcelGrid As C1FlexGrid 'grid used to import from Excel worksheets
         Dim UsingWorksheet As Boolean
         With ThisProject.ProjectData
-            .Comments &= "Data imported from " & DataFileName & vbCrLf
 
             'Check that this project is the same type as the data being imported
             DataTypeConflict = False
@@ -434,6 +433,7 @@ Module modLtBod
                 MessageBox.Show("You cannot import data in this format because it is inconsistent with the data format already being used for this test. For example, if the test is already set up to record data using the standard lab data format, you cannot import data that is in a time series format.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
+            .Comments &= "Data imported from " & DataFileName & vbCrLf
 
             FF = CShort(FreeFile())
 
@@ -721,11 +721,11 @@ Module modLtBod
                     End Select
                 Next
                 .AutoX = FrmDisplayOptions.chkX.Checked
-                .MinX = CSng(FrmDisplayOptions.txtMinX.Text)
-                .MaxX = CSng(FrmDisplayOptions.txtMaxX.Text)
+                If IsNumeric(FrmDisplayOptions.txtMinX.Text) Then .MinX = CSng(FrmDisplayOptions.txtMinX.Text)
+                If IsNumeric(FrmDisplayOptions.txtMaxX.Text) Then .MaxX = CSng(FrmDisplayOptions.txtMaxX.Text)
                 .AutoY = FrmDisplayOptions.chkY.Checked
-                .MinY = CSng(FrmDisplayOptions.txtMinY.Text)
-                .MaxY = CSng(FrmDisplayOptions.txtMaxY.Text)
+                If IsNumeric(FrmDisplayOptions.txtMinY.Text) Then .MinY = CSng(FrmDisplayOptions.txtMinY.Text)
+                If IsNumeric(FrmDisplayOptions.txtMaxY.Text) Then .MaxY = CSng(FrmDisplayOptions.txtMaxY.Text)
                 .Footnote = FrmDisplayOptions.txtFootnote.Text
             End If
         End With

@@ -406,7 +406,6 @@ Module modLtBod
         With ThisProject.ProjectData
 
             Dim FileTitle As String = FileName.Substring(FileName.LastIndexOf("\") + 1)
-            .Comments = .Comments & "Data imported from " & FileTitle & vbCrLf
 
             'First, check that this data format doesn't conflict with the existing data:
             Dim BadFormat As Boolean = False
@@ -438,6 +437,7 @@ Module modLtBod
                                 "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
+            .Comments = .Comments & "Data imported from " & FileTitle & vbCrLf
 
 
             'open file
@@ -710,11 +710,11 @@ Module modLtBod
                     End Select
                 Next
                 .AutoX = Dlg.chkX.Checked
-                .MinX = CDbl(Dlg.txtMinX.Text)
-                .MaxX = CDbl(Dlg.txtMaxX.Text)
+                If IsNumeric(Dlg.txtMinX.Text) Then .MinX = CDbl(Dlg.txtMinX.Text)
+                If IsNumeric(Dlg.txtMaxX.Text) Then .MaxX = CDbl(Dlg.txtMaxX.Text)
                 .AutoY = Dlg.chkY.Checked
-                .MinY = CDbl(Dlg.txtMinY.Text)
-                .MaxY = CDbl(Dlg.txtMaxY.Text)
+                If IsNumeric(Dlg.txtMinY.Text) Then .MinY = CDbl(Dlg.txtMinY.Text)
+                If IsNumeric(Dlg.txtMaxY.Text) Then .MaxY = CDbl(Dlg.txtMaxY.Text)
                 .Footnote = Dlg.txtFootnote.Text
             End If
         End With
