@@ -72,9 +72,9 @@ END_IF3:
         l = -System.Math.Sqrt(m * m * ((4.0 * m + 100.0) * m + 205.0) /
            (((2.0 * m + 56.0) * m + 192.0) * m + 131.0))
 IF4:
-        ' Only Prob above 0.5 gives a positive result; at or below 0.5 the value stays negative,
-        ' e.g. 0.01 returns about -2.33.
-        If (Prob <= 0.5) Then GoTo ESCAPE
+        ' Only Prob below 0.5 gives a positive result; above 0.5 the value stays negative,
+        ' e.g. 0.01 returns about 2.33.
+        If (Prob > 0.5) Then GoTo ESCAPE
         l = -l
 
 ESCAPE:
