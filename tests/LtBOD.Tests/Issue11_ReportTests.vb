@@ -159,10 +159,11 @@ Public Class Issue11_ReportTests
         Dim frm = OpenReport(Function(t) clsProject.FirstOrder(t, 20, 0.1))
         Seeds(frm, 15, 0.05, 0.05, 2, 5)
         ChooseFit(frm, "First Order Fit")
+        Dim entryName = "first fit"
         Dim addEntry = Function(f As Form)
                            Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
                            If box Is Nothing Then Return False
-                           box.Text = "first fit"
+                           box.Text = entryName
                            f.DialogResult = DialogResult.OK
                            Return True
                        End Function
@@ -192,6 +193,12 @@ Public Class Issue11_ReportTests
         ' what was saved into the project.
         frm.TabMain.SelectedTab = frm.tpLog
         Assert.Equal(1, frm.fgLog.Rows.Count - frm.fgLog.Rows.Fixed)
+        ' A second entry takes the next row; the first keeps its own.
+        entryName = "second fit"
+        frm.TabMain.SelectedTab = frm.tpGraphs
+        Dialogs.Answering(DialogResult.OK, Sub() frm.btnLogEntryBod.PerformClick(), addEntry)
+        frm.TabMain.SelectedTab = frm.tpLog
+        Assert.Equal({"1", "first fit", "2", "second fit"}, {frm.fgLog(1, 0), frm.fgLog(1, 1), frm.fgLog(2, 0), frm.fgLog(2, 1)}.Select(Function(o) CStr(o)))
         Dialogs.Answering(DialogResult.Yes, Sub() frm.btnClearLog.PerformClick())
         Assert.Equal(0, Data(frm).ProjectData.NumLogEntries)
         Dialogs.Answering(DialogResult.Yes, Sub() frm.msFileReset.PerformClick())

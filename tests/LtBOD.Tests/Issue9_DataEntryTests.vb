@@ -134,6 +134,13 @@ Public Class Issue9_DataEntryTests
         fg.mnuFGDeleteRows.PerformClick()
         Assert.Equal(1, ThisProject.ProjectData.NumBodPoints)
         Assert.Equal(7.0, ThisProject.ProjectData.BodPoint(1).DoLab)
+        ' Rows selected upwards go the same way: the selection, not the rows below it.
+        TypeRow(fg, 2, "01/05/24 08:00", "", "6.0")
+        TypeRow(fg, 3, "01/07/24 08:00", "", "5.0")
+        fg.Select(3, 1, 2, 1, False)
+        fg.mnuFGDeleteRows.PerformClick()
+        Assert.Equal(1, ThisProject.ProjectData.NumBodPoints)
+        Assert.Equal(7.0, ThisProject.ProjectData.BodPoint(1).DoLab)
         fg.Select(1, 3, 1, 3, False)
         fg.mnuFGShowGraph.PerformClick()
         Assert.Contains(fg.Parent.Controls.Cast(Of Control), Function(c) TypeOf c Is C1.Win.C1Chart.C1Chart AndAlso c.Tag Is fg)
