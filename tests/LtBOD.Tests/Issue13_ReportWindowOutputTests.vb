@@ -81,6 +81,17 @@ Public Class Issue13_ReportWindowOutputTests
         Assert.Contains("~20.00~", t)
         Assert.Contains("Test Name: Out Test", t)
         Assert.Contains("Current BOD Fit Results: NBOD Data", Previewed(f.msReportsNBOD))
+        ' Multiple Reports, Calculated TBOD Results: a row for each point, then the fit's statistics.
+        t = Previewed(f.msReportsMultiple, Function(d)
+                                               Dim m = TryCast(d, frmMultipleReports)
+                                               If m Is Nothing Then Return False
+                                               m.lstReports.SetItemChecked(0, True) : m.lstReports.SetItemChecked(1, False)
+                                               m.optPreview.Checked = True : m.btnMultiple.PerformClick()
+                                               Return True
+                                           End Function)
+        Assert.Contains("Calculated Total BOD Results", t)
+        Assert.Contains("~19.00~", t)
+        Assert.Contains("~Avg Abs Dev:~", t)
 
         Dialogs.Answering(DialogResult.OK, Sub() f.btnLogEntryBod.PerformClick(),
             Function(d)

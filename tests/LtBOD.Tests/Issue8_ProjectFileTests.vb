@@ -81,7 +81,11 @@ Public Class Issue8_ProjectFileTests
         Assert.False(Project(0).ProjectData.Modified)
         MakeProject(3)
         Dim active As Integer = 0
+        ' A day-first locale reads the same dates.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         Assert.True(ReadProject(fn, Nothing, Nothing, False, active))
+        Threading.Thread.CurrentThread.CurrentCulture = culture
         Assert.Equal(1, active)
         Assert.Equal({"Run A", "Run B"}, Names())
         Assert.False(FileIsLegacy)
