@@ -95,6 +95,16 @@ Public Class Issue9_DataEntryTests
             Assert.Equal(1.5, .BodPoint(2).BOD, 3)
             Assert.Equal(4.4, .BodPoint(3).DoTotal, 3)
         End With
+
+        ' Under a day-first locale the grids' month-first dates keep their day.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        TypeRow(main.fgBOD, 3, "01/16/24 08:00")
+        TypeRow(main.fgNit, 2, "01/16/24 08:00")
+        Run(main, "SaveForm")
+        Threading.Thread.CurrentThread.CurrentCulture = culture
+        Assert.Equal(15.0, ThisProject.ProjectData.BodPoint(3).Elapsed, 3)
+        Assert.Equal(#1/16/2024 8:00:00 AM#, ThisProject.ProjectData.NitPoint(2).DateTime)
         main.Dispose()
     End Sub
 
