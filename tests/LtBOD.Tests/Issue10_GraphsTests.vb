@@ -180,6 +180,17 @@ Public Class Issue10_GraphsTests
         Project(0).ProjectData.BodPoint(3).DoLab = 13.5
         Check(main, {0, 7}, {0})
         Assert.Equal(-0.5, main.chtData.AxisY.Min)
+        ' A limit box left blank keeps the limit it had.
+        Click(main, "btnOptions_Click", main.btnOptions,
+            Function(f)
+                Dim dlg = TryCast(f, frmGraphOptions)
+                If dlg Is Nothing Then Return False
+                dlg.txtMinX.Text = "" : dlg.txtMaxX.Text = "14"
+                dlg.DialogResult = DialogResult.OK
+                Return True
+            End Function)
+        Assert.Equal(2.0, main.chtData.AxisX.Min)
+        Assert.Equal(14.0, main.chtData.AxisX.Max)
         main.Dispose()
     End Sub
 
