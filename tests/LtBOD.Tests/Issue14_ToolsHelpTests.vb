@@ -43,6 +43,13 @@ Public Class Issue14_ToolsHelpTests
         calc.optSalCustom.Checked = True
         Invoke(calc, "CalcDoSat")
         Assert.Equal("8.18", calc.txtDoSat.Text)
+        ' Lagged first order with a lag of 2 days: 50% exerted is half the ultimate, whatever the lag.
+        calc.cboFitBod.SelectedIndex = calc.cboFitBod.FindString("Lagged")
+        calc.ds3Bod.Value = 2
+        calc.dsPctExert.Value = 50
+        Invoke(calc, "ds1_ValueChangedByUser", calc.dsPctExert, EventArgs.Empty)
+        Assert.Equal(calc.ds1Bod.Value / 2, calc.dsBODt.Value, 2)
+        Assert.Equal(50.0, calc.dsPctExert.Value, 1)
         calc.Close()
         Assert.Equal(1, NumOtherProjectFiles)
     End Sub
