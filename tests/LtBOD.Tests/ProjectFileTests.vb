@@ -2,10 +2,10 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Issue 8: the project file jobs of the main window's File and Lab Test menus, run through the
+''' The project file jobs of the main window's File and Lab Test menus, run through the
 ''' program's own reading and writing, and its own handlers where they take no file dialog.
 ''' </summary>
-Public Class Issue8_ProjectFileTests
+Public Class ProjectFileTests
 
     ''' <summary>
     ''' A test-made project: "Run A", "Run B" (and "Run C" when asked), each with a description line
@@ -45,7 +45,7 @@ Public Class Issue8_ProjectFileTests
             .BestFitLog(0).KRate2 = 0.44
         End With
         ThisProject = Project(0)
-        Return Path.Combine(Path.GetTempPath(), "issue8_" & Guid.NewGuid().ToString("N") & ".bod")
+        Return Path.Combine(Path.GetTempPath(), "project_" & Guid.NewGuid().ToString("N") & ".bod")
     End Function
 
     ''' <summary>As Sub Main does; the runner's command line is no project, so none is open.</summary>

@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 ''' Data entry jobs: create a lab test, type in the grids and the option fields, the grids' context
 ''' menu, Lab Test > Import Lab Test Data and Tools > Synthetic Data.
 ''' </summary>
-Public Class Issue9_DataEntryTests
+Public Class DataEntryTests
 
     ''' <summary>A started main window holding one new test, as Create New leaves it.</summary>
     Private Shared Function NewMain() As frmMain
@@ -18,7 +18,7 @@ Public Class Issue9_DataEntryTests
         Project = {New clsProject}
         ThisProject = Project(0)
         ThisProject.ProjectData.Name = "Lab1"
-        modLtBod.FileName = Path.Combine(Path.GetTempPath(), "issue9.bod")
+        modLtBod.FileName = Path.Combine(Path.GetTempPath(), "dataentry.bod")
         main.FillProjectList()
         Return main
     End Function
@@ -161,7 +161,7 @@ Public Class Issue9_DataEntryTests
     <Fact>
     Public Sub ImportMenuPreviewsAndImportsTheFile()
         Dim main = NewMain()
-        Dim file = Path.Combine(Path.GetTempPath(), "issue9-lab.txt")
+        Dim file = Path.Combine(Path.GetTempPath(), "dataentry-lab.txt")
         IO.File.WriteAllText(file, "Date	Temp	DO	Reaer	rDO	Remarks" & vbCrLf & "01/01/24 08:00	20	8.5	No		start" & vbCrLf & "01/03/24 08:00	20	7.0	Yes	8.6	" & vbCrLf)
         Dim preview As String = ""
         RunDialog(Of frmImport)(main.msVersionImport, Sub(dlg)
@@ -188,7 +188,7 @@ Public Class Issue9_DataEntryTests
         NumProjects = 1
         Project = {New clsProject}
         ThisProject = Project(0)
-        Dim csv = Path.Combine(Path.GetTempPath(), "issue9-ts.csv")
+        Dim csv = Path.Combine(Path.GetTempPath(), "dataentry-ts.csv")
         IO.File.WriteAllText(csv, "0,9.0" & vbCrLf & "2.5,7.5" & vbCrLf)
         Import(csv, 0, False)
         With ThisProject.ProjectData
@@ -202,7 +202,7 @@ Public Class Issue9_DataEntryTests
         Assert.Single(msgs)
         Assert.Equal(2, ThisProject.ProjectData.NumBodPoints)
 
-        Dim xlsx = Path.Combine(Path.GetTempPath(), "issue9-nit.xlsx")
+        Dim xlsx = Path.Combine(Path.GetTempPath(), "dataentry-nit.xlsx")
         Dim grid As New C1.Win.FlexGrid.C1FlexGrid
         grid.Rows.Count = 3 : grid.Cols.Count = 5
         grid(1, 1) = "01/01/24 08:00" : grid(1, 2) = 3.0 : grid(1, 3) = 2.0 : grid(1, 4) = 0.5

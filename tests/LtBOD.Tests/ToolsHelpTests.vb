@@ -2,10 +2,10 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Issue 14: Tools > Calculator, the Other Files tab, the information pages, the Help menu's
+''' Tools > Calculator, the Other Files tab, the information pages, the Help menu's
 ''' documents, context help, technical support, About and the update check.
 ''' </summary>
-Public Class Issue14_ToolsHelpTests
+Public Class ToolsHelpTests
 
     Private Shared Function Invoke(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)

@@ -2,16 +2,16 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Issue 12: the report window's advanced analysis (multi-component fits, advanced editing, the
+''' The report window's advanced analysis (multi-component fits, advanced editing, the
 ''' chart's point editing), Fix &amp; Fit and the saving of residuals, as the menus and buttons run them.
 ''' </summary>
-Public Class Issue12_AdvancedAnalysisTests
+Public Class AdvancedAnalysisTests
 
     ''' <summary>A lab test of 12 TBOD points (a fast and a slow first-order part) and 6 NBOD points.</summary>
     Private Function NewProject() As clsProject
         Dim p As New clsProject
         With p.ProjectData
-            .Name = "Issue12"
+            .Name = "Advanced"
             .DataTypeBOD = clsProject.enumDataType.LabTS1
             Dim Days() As Double = {0, 1, 2, 3, 5, 7, 10, 14, 20, 28, 40, 60}
             .NumBodPoints = Days.Length
@@ -109,7 +109,7 @@ Public Class Issue12_AdvancedAnalysisTests
     End Function
 
     ''' <summary>
-    ''' Job 1: the TBOD dataset becomes component 0, a first-order fit is calculated, Save &amp;
+    ''' The TBOD dataset becomes component 0, a first-order fit is calculated, Save &amp;
     ''' Subtract adds the residuals as a new component, Save &amp; Shift Axis adds one shifted to a
     ''' chosen point, and Remove Current takes the last one off again, grid and combo following.
     ''' </summary>
@@ -172,7 +172,7 @@ Public Class Issue12_AdvancedAnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Job 2: Advanced Editing's menu offers Enable, which lets the grid be edited; Delete drops
+    ''' Advanced Editing's menu offers Enable, which lets the grid be edited; Delete drops
     ''' the selected rows, Keep Range keeps the ones typed, Insert BODu Point appends (200, 100) and
     ''' Reset Origin shifts the points to the chosen one, dropping those before it.
     ''' </summary>
@@ -213,7 +213,7 @@ Public Class Issue12_AdvancedAnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Job 2 on the chart: with editing enabled a click selects the point (and its grid row), a
+    ''' On the chart: with editing enabled a click selects the point (and its grid row), a
     ''' drag moves it to the mouse's BOD, Esc clears the selection and Del removes the point.
     ''' </summary>
     <Fact>
@@ -251,7 +251,7 @@ Public Class Issue12_AdvancedAnalysisTests
     End Sub
 
     ''' <summary>
-    ''' Job 3: Fix TBOD fixes the TBOD curve as NodTotalBOD and leaves its residuals as the TBOD
+    ''' Fix TBOD fixes the TBOD curve as NodTotalBOD and leaves its residuals as the TBOD
     ''' data to fit; the fitted residuals then go to a new time-series test (File > Save Current
     ''' Residuals...).
     ''' </summary>

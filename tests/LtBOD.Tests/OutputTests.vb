@@ -7,7 +7,7 @@ Imports OfficeOpenXml
 ''' Output jobs: reports and grids sent to a text file, an Excel workbook, a preview and a
 ''' printer; page setup; multiple reports and report options.
 ''' </summary>
-Public Class Issue13_OutputTests
+Public Class OutputTests
 
     ''' <summary>A project of one test with two BOD points and a report heading.</summary>
     Private Shared Function MakeProject() As clsProject

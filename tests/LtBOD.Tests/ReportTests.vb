@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' The report window's standard analysis, opened as frmMain.AnalyzeSimple opens it, with lab
 ''' points computed from known parameters.
 ''' </summary>
-Public Class Issue11_ReportTests
+Public Class ReportTests
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
     ''' <summary>A one-test project whose BOD points follow F(t) at 2, 4, ... 2n days, shown in a new report window.</summary>
@@ -53,7 +53,7 @@ Public Class Issue11_ReportTests
     End Sub
 
     ''' <summary>
-    ''' Job 1: each fit type finds again the parameters its points were computed from; a slider
+    ''' Each fit type finds again the parameters its points were computed from; a slider
     ''' moves the curve off the fit, Recalc Best Fit brings it back, and Show Results reports it.
     ''' </summary>
     <Fact>
@@ -111,7 +111,7 @@ Public Class Issue11_ReportTests
     ''' <summary>
     ''' A fit that cannot move (a BODu seed of 0 leaves KRate without a derivative) keeps the seeds
     ''' and Show Results reports that it stopped after one iteration; the iteration limit of
-    ''' Tools > Options stops a fit that has not converged (job 4).
+    ''' Tools > Options stops a fit that has not converged.
     ''' </summary>
     <Fact>
     Public Sub FitsThatCannotConvergeReportTheirIterations()
@@ -173,7 +173,7 @@ Public Class Issue11_ReportTests
 
         Dim asked = Dialogs.Answering(DialogResult.Yes, Sub() frm.msFileSaveAnalysis.PerformClick())
         Assert.Single(asked)
-        Dim bod = Path.Combine(Path.GetTempPath(), "issue11.bod")
+        Dim bod = Path.Combine(Path.GetTempPath(), "report.bod")
         Dim written, read As Boolean
         Dim msgs = Dialogs.Answering(DialogResult.OK, Sub()
                                                         written = WriteProject(bod)
@@ -217,7 +217,7 @@ Public Class Issue11_ReportTests
         Assert.True(frm.IsDisposed)
     End Sub
 
-    ''' <summary>Job 5: the Kinetic Models and Procedures tabs load their pages from the help folder.</summary>
+    ''' <summary>The Kinetic Models and Procedures tabs load their pages from the help folder.</summary>
     <Fact>
     Public Sub InformationTabsLoadTheirPages()
         Dim frm = OpenReport(Function(t) clsProject.FirstOrder(t, 20, 0.1))

@@ -4,10 +4,10 @@ Imports System.Windows.Forms
 Imports OfficeOpenXml
 
 ''' <summary>
-''' Issue 13, job 4: the report window's Reports menu (current TBOD/NBOD results, calculated
+''' The report window's Reports menu (current TBOD/NBOD results, calculated
 ''' results, analysis log) and its File output items (text file, Excel, preview, print).
 ''' </summary>
-Public Class Issue13_ReportWindowOutputTests
+Public Class ReportWindowOutputTests
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
     ''' <summary>A test of 10 points on a first-order curve (BODu 20, KRate 0.1), opened in the report window and fitted.</summary>
@@ -64,7 +64,7 @@ Public Class Issue13_ReportWindowOutputTests
                        d.DialogResult = DialogResult.OK
                        Return True
                    End If
-                   Return path IsNot Nothing AndAlso Issue13_OutputTests.SaveTo(path)(d)
+                   Return path IsNot Nothing AndAlso OutputTests.SaveTo(path)(d)
                End Function
     End Function
 

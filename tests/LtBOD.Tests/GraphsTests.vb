@@ -8,7 +8,7 @@ Imports C1.Win.Chart
 ''' The Graphs tab of the main window: DrawGraph's series from the tests' own numbers, the options
 ''' that change the drawing, Graph Options..., and the chart's context menu.
 ''' </summary>
-Public Class Issue10_GraphsTests
+Public Class GraphsTests
 
     ''' <summary>A standard-lab test: BOD readings (day of January 2024, lab DO, reaerated-to DO, temperature) and nitrogen readings (day, TKN, NH3, NO3).</summary>
     Private Shared Function MakeTest(name As String, bod As Double()(), nit As Double()()) As clsProject
@@ -219,7 +219,7 @@ Public Class Issue10_GraphsTests
         Assert.Equal(New Size(main.chtData.Width \ 2, main.chtData.Height \ 2), img.Size)
         Assert.NotEqual(SystemColors.Info.ToArgb(), img.GetPixel(img.Width - 2, img.Height - 2).ToArgb())
         ' Export to Excel: the save dialog can't be driven, so the branch's own calls with a file name.
-        Dim xls As String = Path.Combine(Path.GetTempPath(), "issue10-chart.xls")
+        Dim xls As String = Path.Combine(Path.GetTempPath(), "graphs-chart.xls")
         File.Delete(xls)
         With New clsExcel(xls)
             .ExportC1Chart(CObj(main.chtData), FontScaleFactor)
