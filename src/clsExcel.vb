@@ -288,36 +288,11 @@ Public Class clsExcel
 					xa.HasMajorGridlines = .GridMajor.Visible
 					xa.HasMinorGridlines = .GridMinor.Visible
 					If .GridMajor.Visible Then
-						If .GridMajor.Pattern = C1.Win.C1Chart.LinePatternEnum.Dash Then
-							xa.MajorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDash
-						ElseIf .GridMajor.Pattern = C1.Win.C1Chart.LinePatternEnum.DashDot Then
-							xa.MajorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDashDot
-						ElseIf .GridMajor.Pattern = C1.Win.C1Chart.LinePatternEnum.DashDotDot Then
-							xa.MajorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDashDotDot
-						ElseIf .GridMajor.Pattern = C1.Win.C1Chart.LinePatternEnum.Dot Then
-							xa.MajorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDot
-						' The gridline is visible here, so None falls back to a solid line.
-						ElseIf .GridMajor.Pattern = C1.Win.C1Chart.LinePatternEnum.None Then
-							xa.MajorGridlines.Border.LineStyle = Excel.XlLineStyle.xlContinuous
-						ElseIf .GridMajor.Pattern = C1.Win.C1Chart.LinePatternEnum.Solid Then
-							xa.MajorGridlines.Border.LineStyle = Excel.XlLineStyle.xlContinuous
-						End If
+						xa.MajorGridlines.Border.LineStyle = ExcelLineStyle(.GridMajor.Pattern)
 						xa.MajorGridlines.Border.Color = ColorTranslator.ToWin32(.GridMajor.Color)
 					End If
 					If .GridMinor.Visible Then
-						If .GridMinor.Pattern = C1.Win.C1Chart.LinePatternEnum.Dash Then
-							xa.MinorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDash
-						ElseIf .GridMinor.Pattern = C1.Win.C1Chart.LinePatternEnum.DashDot Then
-							xa.MinorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDashDot
-						ElseIf .GridMinor.Pattern = C1.Win.C1Chart.LinePatternEnum.DashDotDot Then
-							xa.MinorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDashDotDot
-						ElseIf .GridMinor.Pattern = C1.Win.C1Chart.LinePatternEnum.Dot Then
-							xa.MinorGridlines.Border.LineStyle = Excel.XlLineStyle.xlDot
-						ElseIf .GridMinor.Pattern = C1.Win.C1Chart.LinePatternEnum.None Then
-							xa.MinorGridlines.Border.LineStyle = Excel.XlLineStyle.xlContinuous
-						ElseIf .GridMinor.Pattern = C1.Win.C1Chart.LinePatternEnum.Solid Then
-							xa.MinorGridlines.Border.LineStyle = Excel.XlLineStyle.xlContinuous
-						End If
+						xa.MinorGridlines.Border.LineStyle = ExcelLineStyle(.GridMinor.Pattern)
 						xa.MinorGridlines.Border.Color = ColorTranslator.ToWin32(.GridMinor.Color)
 					End If
 					xa.ScaleType = IIf(.IsLogarithmic, Excel.XlScaleType.xlScaleLogarithmic, Excel.XlScaleType.xlScaleLinear)
@@ -446,6 +421,7 @@ Public Class clsExcel
 			Case C1.Win.C1Chart.LinePatternEnum.Dot
 				Return Excel.XlLineStyle.xlDot
 			Case Else
+				' Solid, and None on a gridline that is visible, give a solid line.
 				Return Excel.XlLineStyle.xlContinuous
 		End Select
 	End Function
