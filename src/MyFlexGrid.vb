@@ -23,7 +23,7 @@ Public Class MyFlexGrid
 
     End Sub
 
-    Private Function MeasureText(ByVal Text As String, ByVal Fnt As Font) As SizeF
+    Friend Function MeasureText(ByVal Text As String, ByVal Fnt As Font) As SizeF
         Using g As Graphics = Me.CreateGraphics
             Return g.MeasureString(Text, Fnt)
         End Using

@@ -180,9 +180,7 @@ Public Class frmPrint
                     If IsNumeric(.Item(row, col)) Then
                         IsNum = True
                     End If
-                    Using g As Graphics = .CreateGraphics
-                        maxLength = Max(maxLength, g.MeasureString(.Item(row, col), .Font).Width)
-                    End Using
+                    maxLength = Max(maxLength, .MeasureText(.Item(row, col), .Font).Width)
                 Next row
                 If IsNum Then
                     'numbers go to the right
@@ -209,10 +207,7 @@ Public Class frmPrint
                 'loop through text columns
                 For row = destRow To .Rows.Count - 1
 
-                    Dim textWidth As Single
-                    Using g As Graphics = .CreateGraphics
-                        textWidth = g.MeasureString(.Item(row, col), .Font).Width
-                    End Using
+                    Dim textWidth As Single = .MeasureText(.Item(row, col), .Font).Width
                     If textWidth > maxWidth Then maxWidth = textWidth
 
                 Next row
