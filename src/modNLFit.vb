@@ -465,11 +465,11 @@ BEGIN:
 
         If NTRY = 0 Then GoTo 111
 
-        Call FIND(N, BB, BMATRIX, D, XINV, GMATRIX, p, P1, [STEP])
+        Call FIND(N, BB, BMATRIX, D, XINV, GMATRIX, p, P1, 0.0)
 
         If M > N Then
             For J = 1 To N
-                ' Residual variance FSQ/(M-N) times the diagonal of XINV at the current damping.
+                ' Residual variance FSQ/(M-N) times the diagonal of the undamped XINV.
                 ' For example, FSQ=2, M=12, N=2 and XINV(1,1)=0.5 give sqrt(0.1)=0.316. With M <=
                 ' N, SDev is left unchanged.
                 SDev(J) = Math.Sqrt(XINV(J, J) * FSQ / (M - N))

@@ -111,7 +111,7 @@ Public Class ReportTests
     ''' <summary>
     ''' A fit that cannot move (a BODu seed of 0 leaves KRate without a derivative) keeps the seeds
     ''' and Show Results reports that it stopped after one iteration; the iteration limit of
-    ''' Tools > Options stops a fit that has not converged.
+    ''' Tools > Options stops a fit that has not converged, and its BODu limit holds one.
     ''' </summary>
     <Fact>
     Public Sub FitsThatCannotConvergeReportTheirIterations()
@@ -138,6 +138,16 @@ Public Class ReportTests
         c = ChooseFit(frm, "First Order Fit")
         Assert.Equal(2, c.NumIter)
         Assert.NotEqual(20, Math.Round(c.BODu, 2))
+        frm.Dispose()
+
+        ' A fit held at the BODu maximum of Tools > Options ends on a refused step; its standard
+        ' deviations are still those of the fit, not near zero.
+        frm = OpenReport(Function(t) clsProject.FirstOrder(t, 20, 0.1) + (CInt(t / 2) Mod 3 - 1) * 0.5, 12)
+        Seeds(frm, 15, 0.05, 0.05, 2, 5)
+        Data(frm).ProjectData.Preferences.BODu.Maximum = 19.5
+        c = ChooseFit(frm, "First Order Fit")
+        Assert.Equal(19.5, c.BODu, 2)
+        Assert.Equal(0.5, c.SDevBODu, 1)
         frm.Dispose()
 
         ' Fewer points than parameters: the fit runs without an error.
