@@ -322,7 +322,7 @@ Partial Public Class frmReport
                         If .Name Like "*TBOD*" Then
                             DataSeries = enumDataSeries.TotalBOD
                         Else
-                            DataSeries = enumDataSeries.TotalBOD
+                            DataSeries = enumDataSeries.Nitrogen
                         End If
                         ThisProject.ProjectData.Component(DataSeries).DataPoint(SelectedPointIndex + 1).BOD = mouseY
                         If PointIndex <> 0 Then
@@ -331,8 +331,8 @@ Partial Public Class frmReport
                                     Max({Val(.DataSource(PointIndex - 1).X), mouseX})
                             Else
                                 ThisProject.ProjectData.Component(DataSeries).DataPoint(PointIndex + 1).Elapsed =
-                                    Max({Val(.DataSource(PointIndex - 1)),
-                                    Min({Val(.DataSource(PointIndex + 1).Y), mouseY})})
+                                    Max({Val(.DataSource(PointIndex - 1).X),
+                                    Min({Val(.DataSource(PointIndex + 1).X), mouseX})})
                             End If
                         End If
                     End If
@@ -354,6 +354,8 @@ Partial Public Class frmReport
                     StatusBarPanelText.Text = ""
                     DrawGraph()
                 Case Keys.Delete
+                    ' With no point selected there is nothing to delete.
+                    If SelectedSeriesIndex = -1 Then Exit Sub
                     ' This assumes the series DataSource is a List(Of clsChartData); the cast
                     ' fails for any other type. The point's grid row goes too, since the redraw
                     ' saves the component from the grid. Selection is cleared afterwards because the

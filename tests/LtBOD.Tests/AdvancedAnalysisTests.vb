@@ -237,6 +237,9 @@ Public Class AdvancedAnalysisTests
 
         Run(f, "chtMulti_KeyUp", f.chtMulti, New KeyEventArgs(Keys.Escape))
         Assert.Equal(-1, CInt(GetType(frmReport).GetField("SelectedSeriesIndex", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+        ' Delete with no point selected deletes nothing.
+        Run(f, "chtMulti_KeyUp", f.chtMulti, New KeyEventArgs(Keys.Delete))
+        Assert.Equal(12, Data(f).Component(0).NumPoints)
 
         Dim Moved As Double = Data(f).Component(0).DataPoint(11).BOD
         Run(f, "chtMulti_MouseDown", f.chtMulti, Mouse(f, 40, Moved))
