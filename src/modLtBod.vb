@@ -470,6 +470,7 @@ Module modLtBod
                 End If
 
                 Do
+                    Dim PointsBefore As Integer = .NumBodPoints + .NumNitPoints
                     If Excel Then
                         For i As Integer = 1 To Grid.Cols.Count - 1
                             InputLine(i - 1) = Grid.GetData(RowNum, i)
@@ -517,7 +518,8 @@ Module modLtBod
                         .NitPoint(.NumNitPoints).DateTime = CDate(InputLine(0))
                     End If
 
-                    Select Case ImportFormat
+                    ' A line that added no point (a heading or a note) sets no values.
+                    Select Case If(.NumBodPoints + .NumNitPoints > PointsBefore, ImportFormat, -1)
                         Case 0, 3 'records date/time (first column) and DOLAB at time 1.
                             With .BodPoint(.NumBodPoints)
                                 If UBound(InputLine) >= 1 Then
@@ -562,12 +564,12 @@ Module modLtBod
                                     If UBound(InputLine) >= 8 AndAlso ImportFormat = 8 Then .Remarks = InputLine(8)
                                 End With
                             End If
-                            If ImportFormat = 8 AndAlso UBound(InputLine) >= 8 AndAlso IsDate(InputLine(0)) AndAlso IsNumeric(InputLine(7)) Then
+                            If ImportFormat = 8 AndAlso UBound(InputLine) >= 7 AndAlso IsDate(InputLine(0)) AndAlso IsNumeric(InputLine(7)) Then
                                 With .NitPoint(.NumNitPoints)
                                     .TKN = Val(InputLine(5))
                                     .NH3 = Val(InputLine(6))
                                     .NO3 = Val(InputLine(7))
-                                    .Remarks = InputLine(8)
+                                    If UBound(InputLine) >= 8 Then .Remarks = InputLine(8)
                                 End With
                             End If
                         Case 9 'records date and time, and Y value

@@ -180,8 +180,9 @@ Public Class DataEntryTests
     End Sub
 
     ''' <summary>
-    ''' Comma-separated elapsed times, an .xlsx of nitrogen readings, and a format that clashes
-    ''' with the test's data type.
+    ''' Comma-separated elapsed times ending in a note line, an .xlsx of nitrogen readings, a
+    ''' format that clashes with the test's data type, and lab rows with nitrogen readings but no
+    ''' remarks column.
     ''' </summary>
     <Fact>
     Public Sub ImportFormatsReadTextAndWorkbooks()
@@ -189,7 +190,7 @@ Public Class DataEntryTests
         Project = {New clsProject}
         ThisProject = Project(0)
         Dim csv = Path.Combine(Path.GetTempPath(), "dataentry-ts.csv")
-        IO.File.WriteAllText(csv, "0,9.0" & vbCrLf & "2.5,7.5" & vbCrLf)
+        IO.File.WriteAllText(csv, "0,9.0" & vbCrLf & "2.5,7.5" & vbCrLf & "end of test,checked" & vbCrLf)
         Import(csv, 0, False)
         With ThisProject.ProjectData
             Assert.Equal(clsProject.enumDataType.LabTS1, .DataTypeBOD)
@@ -223,6 +224,14 @@ Public Class DataEntryTests
             Assert.Equal(1.5, .NitPoint(2).NO3, 3)
             Assert.Equal(2.0, .NitPoint(2).TKN, 3)
         End With
+
+        Project = {New clsProject}
+        ThisProject = Project(0)
+        Dim lab = Path.Combine(Path.GetTempPath(), "dataentry-labnit.txt")
+        IO.File.WriteAllText(lab, String.Join(vbTab, "01/01/24 08:00", "20", "8.5", "No", "", "3.0", "2.0", "0.5") & vbCrLf)
+        Import(lab, 8, False)
+        Assert.Equal(8.5, ThisProject.ProjectData.BodPoint(1).DoLab, 3)
+        Assert.Equal(3.0, ThisProject.ProjectData.NitPoint(1).TKN, 3)
     End Sub
 
     <Fact>
