@@ -140,8 +140,8 @@ Public Class ReportTests
         Assert.NotEqual(20, Math.Round(c.BODu, 2))
         frm.Dispose()
 
-        ' A fit held at the BODu maximum of Tools > Options ends on a refused step; its standard
-        ' deviations are still those of the fit, not near zero.
+        ' A fit held at the BODu maximum of Tools > Options ends with its steps heavily damped;
+        ' its standard deviations are still those of the fit, not near zero.
         frm = OpenReport(Function(t) clsProject.FirstOrder(t, 20, 0.1) + (CInt(t / 2) Mod 3 - 1) * 0.5, 12)
         Seeds(frm, 15, 0.05, 0.05, 2, 5)
         Data(frm).ProjectData.Preferences.BODu.Maximum = 19.5
